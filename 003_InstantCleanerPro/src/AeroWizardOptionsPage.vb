@@ -213,7 +213,7 @@ Class AeroWizardOptionsPage
         If Settings.ScheduleScans Then cmbScheduleDay.SelectedIndex = Settings.ScheduleScansDay Else cmbScheduleDay.SelectedIndex = DateTime.Now.DayOfWeek
 
         ' The Unix epoch marks a time that was never set, so the current time is shown instead.
-        If Settings.ScheduleScansTime = Settings.UnixEpoch() Then
+        If Settings.ScheduleScansTime = Settings.UnixEpoch Then
             dtpScheduleTime.Value = DateTime.Now
         Else
             dtpScheduleTime.Value = Settings.ScheduleScansTime

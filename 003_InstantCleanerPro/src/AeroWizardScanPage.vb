@@ -1,5 +1,239 @@
 Option Explicit On
 
+Imports InstantCleanerPro.Scanner
+
+''' <summary>
+''' One check box per category under a check box per section with its logo: the built-in sections
+''' and the plug-ins' ExtensionSupport.ScanSections. Clicking a logo opens the section's
+''' categories in AeroWizardScanPageHelperDialog. The checked names are kept under
+''' Settings.RememberScanPrefs; an automated run goes on with them by itself.
+''' </summary>
+Partial Friend Class AeroWizardScanPage
+
+    ' section check box (Tag = ScanSection) -> ArrayList of its category check boxes
+    Private m_dict As New Hashtable
+    ' category check box (Tag = ItemCategory) -> its section check box
+    Private m_dictControls As New Hashtable
+    ' every category check box, in the order shown
+    Private m_alCategories As New ArrayList
+    ' caption and check box name of each built-in category, which is created without them
+    Private m_captions As New Hashtable
+    Private m_strSaved As String
+    Private m_nTop As Integer = 4
+    Private m_bSuspend As Boolean = False
+
+    Public Sub New()
+        InitializeComponent()
+
+        Dim resources As New System.ComponentModel.ComponentResourceManager(GetType(AeroWizardScanPage))
+        Dim ie As New ScanSection("&Internet Explorer")
+        ie.Logo = CType(resources.GetObject("InternetExplorer.Logo"), Image)
+        AddCaption(ie, ItemCategories.InternetExplorerAddressBarHistory, "Address bar history", "cbIEAddressBar")
+        AddCaption(ie, ItemCategories.InternetExplorerCache, "Temporary Internet files", "cbIECache")
+        AddCaption(ie, ItemCategories.InternetExplorerCookies, "Cookies", "cbIECookies")
+        AddCaption(ie, ItemCategories.InternetExplorerVisitedURLs, "Visited web sites", "cbIEVisited")
+        AddCaption(ie, ItemCategories.InternetExplorerAutoComplete, "AutoComplete data", "cbIEAutoComplete")
+
+        Dim ff As New ScanSection("&FireFox")
+        ff.Logo = CType(resources.GetObject("FireFox.Logo"), Image)
+        AddCaption(ff, ItemCategories.FireFoxHistory, "History", "cbFFHistory")
+        AddCaption(ff, ItemCategories.FireFoxCookies, "Cookies", "cbFFCookies")
+        AddCaption(ff, ItemCategories.FireFoxCache, "Cache", "cbFFCache")
+        AddCaption(ff, ItemCategories.FireFoxSavedForms, "Saved forms", "cbFFForms")
+        AddCaption(ff, ItemCategories.FireFoxPasswords, "Saved passwords", "cbFFPasswords")
+        AddCaption(ff, ItemCategories.FireFoxDownloads, "Download history", "cbFFDownloads")
+
+        Dim win As New ScanSection("&Windows")
+        win.Logo = CType(resources.GetObject("Windows.Logo"), Image)
+        AddCaption(win, ItemCategories.Documents, "Recent documents", "cbDocuments")
+        AddCaption(win, ItemCategories.RecycleBin, "Recycle Bin", "cbRecycleBin")
+        AddCaption(win, ItemCategories.Run, "Run history", "cbRun")
+        AddCaption(win, ItemCategories.Search, "Search history", "cbSearch")
+        AddCaption(win, ItemCategories.Temp, "Temporary files", "cbTemp")
+        AddCaption(win, ItemCategories.WindowsTemp, "Windows temporary files", "cbWindowsTemp")
+        AddCaption(win, ItemCategories.StartMenuClick, "Start menu click history", "cbStartMenuClick")
+        AddCaption(win, ItemCategories.StartMenuOrder, "Start menu order", "cbStartMenuOrder")
+        AddCaption(win, ItemCategories.Clipboard, "Clipboard", "cbClipboard")
+
+        Dim apps As New ScanSection("&Applications")
+        apps.Logo = CType(resources.GetObject("Applications.Logo"), Image)
+        AddCaption(apps, ItemCategories.Paint, "Paint recent files", "cbPaint")
+        AddCaption(apps, ItemCategories.WordPad, "WordPad recent files", "cbWordPad")
+        AddCaption(apps, ItemCategories.MediaPlayerHistory, "Media Player history", "cbMediaPlayerHistory")
+        AddCaption(apps, ItemCategories.MediaPlayerLists, "Media Player lists", "cbMediaPlayerLists")
+
+        m_strSaved = Settings.ReadString(Settings.RememberScanPrefs)
+        pnlSections.SuspendLayout()
+        For Each section As ScanSection In New ScanSection() {ie, ff, win, apps}
+            AddSection(section)
+        Next
+        ' Nothing before ExtensionSupport.LoadExtensions has run.
+        If ExtensionSupport.ScanSections IsNot Nothing Then
+            For Each section As ScanSection In ExtensionSupport.ScanSections
+                AddSection(section)
+            Next
+        End If
+        pnlSections.ResumeLayout()
+    End Sub
+
+    Private Sub AddCaption(ByVal section As ScanSection, ByVal category As ItemCategory, ByVal text As String, ByVal name As String)
+        section.Categories.Add(category)
+        m_captions(category) = New String() {text, name}
+    End Sub
+
+    Private Function NewCheckBox(ByVal text As String, ByVal x As Integer, ByVal width As Integer) As CheckBox
+        Dim cb As New CheckBox
+        cb.Text = text
+        cb.FlatStyle = FlatStyle.System
+        cb.Location = New Point(x, m_nTop)
+        cb.Size = New Size(width, 19)
+        pnlSections.Controls.Add(cb)
+        Return cb
+    End Function
+
+    ''' <summary>
+    ''' The logo sits left, the section box beside it and its categories in two columns below.
+    ''' With nothing saved yet every category starts checked.
+    ''' </summary>
+    Private Sub AddSection(ByVal section As ScanSection)
+        Dim top As Integer = m_nTop
+        Dim cb As CheckBox = NewCheckBox(section.Name, 88, 240)
+        cb.Font = New Font(Font, FontStyle.Bold)
+        cb.Tag = section
+
+        Dim pb As New PictureBox
+        pb.Location = New Point(8, top)
+        pb.Size = New Size(72, 72)
+        pb.SizeMode = PictureBoxSizeMode.Zoom
+        pb.Image = section.Logo
+        pb.Tag = cb
+        pb.Cursor = Cursors.Hand
+        toolTip.SetToolTip(pb, "Click to choose the categories...")
+        AddHandler pb.Click, AddressOf OnLogoClicked
+        pnlSections.Controls.Add(pb)
+
+        Dim children As New ArrayList
+        For Each category As ItemCategory In section.Categories
+            If children.Count Mod 2 = 0 Then m_nTop += 22
+            Dim caption As String() = CType(m_captions(category), String())
+            If caption Is Nothing Then caption = New String() {category.Text, category.Name}
+            Dim child As CheckBox = NewCheckBox(caption(0), 104 + (children.Count Mod 2) * 216, 210)
+            child.Name = caption(1)
+            child.Tag = category
+            child.Checked = m_strSaved.Length = 0 OrElse (";" & m_strSaved & ";").Contains(";" & child.Name & ";")
+            AddHandler child.CheckedChanged, AddressOf OnCategoryCheckedChanged
+            children.Add(child)
+            m_dictControls(child) = cb
+            m_alCategories.Add(child)
+        Next
+        m_dict(cb) = children
+        UpdateSection(cb)
+        AddHandler cb.CheckedChanged, AddressOf OnSectionCheckedChanged
+
+        m_nTop = Math.Max(m_nTop + 22, top + 72) + 10
+    End Sub
+
+    ''' <summary>
+    ''' Checked when all its categories are, indeterminate when some are.
+    ''' </summary>
+    Private Sub UpdateSection(ByVal cb As CheckBox)
+        Dim children As ArrayList = CType(m_dict(cb), ArrayList)
+        Dim nChecked As Integer = 0
+        For Each child As CheckBox In children
+            If child.Checked Then nChecked += 1
+        Next
+        m_bSuspend = True
+        If nChecked = 0 Then
+            cb.CheckState = CheckState.Unchecked
+        ElseIf nChecked = children.Count Then
+            cb.CheckState = CheckState.Checked
+        Else
+            cb.CheckState = CheckState.Indeterminate
+        End If
+        m_bSuspend = False
+    End Sub
+
+    Private Sub OnSectionCheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If m_bSuspend Then Return
+        Dim cb As CheckBox = CType(sender, CheckBox)
+        m_bSuspend = True
+        For Each child As CheckBox In CType(m_dict(cb), ArrayList)
+            child.Checked = cb.Checked
+        Next
+        m_bSuspend = False
+        UpdateNext()
+    End Sub
+
+    Private Sub OnCategoryCheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If m_bSuspend Then Return
+        UpdateSection(CType(m_dictControls(sender), CheckBox))
+        UpdateNext()
+    End Sub
+
+    Private Sub UpdateNext()
+        If Wizard IsNot Nothing Then
+            Wizard.ForwardButtonNecessaryChange(ForwardButtonNecessary)
+        End If
+    End Sub
+
+    Private Sub OnLogoClicked(ByVal sender As Object, ByVal e As EventArgs)
+        Dim cb As CheckBox = CType(CType(sender, PictureBox).Tag, CheckBox)
+        Using dlg As New AeroWizardScanPageHelperDialog
+            dlg.Text = cb.Text.Replace("&", "")
+            dlg.PopulateItems(CType(m_dict(cb), ArrayList))
+            dlg.ShowDialog(FindForm())
+        End Using
+    End Sub
+
+    Private Function GetCheckedCategories() As ArrayList
+        Dim alChecked As New ArrayList
+        For Each child As CheckBox In m_alCategories
+            If child.Checked Then alChecked.Add(child)
+        Next
+        Return alChecked
+    End Function
+
+    ''' <summary>
+    ''' The progress and results pages get only the checked categories and the sections that have
+    ''' any, so a section the user left out is not reported as "No items found".
+    ''' </summary>
+    Public Overrides Function GetNextPage() As AeroWizardPage
+        Dim alChecked As ArrayList = GetCheckedCategories()
+        If alChecked.Count = 0 Then Return Nothing
+
+        Dim dict As New Hashtable
+        Dim dictControls As New Hashtable
+        Dim names(alChecked.Count - 1) As String
+        For i As Integer = 0 To alChecked.Count - 1
+            Dim child As CheckBox = CType(alChecked(i), CheckBox)
+            Dim cb As CheckBox = CType(m_dictControls(child), CheckBox)
+            If Not dict.Contains(cb) Then dict(cb) = New ArrayList
+            CType(dict(cb), ArrayList).Add(child)
+            dictControls(child) = cb
+            names(i) = child.Name
+        Next
+        Settings.WriteString(Settings.RememberScanPrefs, String.Join(";", names))
+
+        Return New AeroWizardScanProgressPage(alChecked, dict, dictControls)
+    End Function
+
+    Public Overrides Sub Reload()
+        ' A scheduled scan or the global hotkey goes on with the remembered choices.
+        If IsFirstTime AndAlso Wizard.IsAutomated Then
+            Wizard.GoForward()
+        End If
+
+        MyBase.Reload()
+    End Sub
+
+    Public Overrides ReadOnly Property ForwardButtonNecessary() As Boolean
+        Get
+            Return GetCheckedCategories().Count > 0
+        End Get
+    End Property
+End Class
+
+
 Friend Class AeroWizardScanPageHelperDialog
 
     Public Sub New()
