@@ -7,12 +7,15 @@ set -eo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 cmd=${1:-start}
 shift || true
-bin=$here/003_InstantCleanerPro/src/bin/Debug
+config=${ICP_CONFIGURATION:-Debug}
+bin=$here/003_InstantCleanerPro/src/bin/$config
 packages=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 
-dotnet build "$here/tests/InstantCleanerPro.Tests.vbproj" -nologo -v q -clp:ErrorsOnly
+dotnet build "$here/tests/InstantCleanerPro.Tests.vbproj" -c "$config" -nologo -v q -clp:ErrorsOnly
 
 sandbox=${ICP_SANDBOX:-$here/.sandbox}
+# The tests begin on a new machine: a fresh sandbox, so the trial starts with all its days and cleans.
+[ "$cmd" = test ] && rm -rf "$sandbox/test" && sandbox=$sandbox/test
 mkdir -p "$sandbox"/{home,ProgramData,registry,AppData/Roaming,AppData/Local,Windows/Temp,Temp,UrlCache,Credentials,PStore,Outlook,updates}
 sandbox=$(cd "$sandbox" && pwd)
 export MONO_IOMAP=all HOME=$sandbox/home XDG_DATA_HOME=$sandbox/home/.local/share MONO_REGISTRY_PATH=$sandbox/registry
@@ -36,7 +39,7 @@ xrun+=(env TEMP=$sandbox/Temp TMP=$sandbox/Temp TMPDIR=$sandbox/Temp)
 if [ "$cmd" = test ]; then
   cd "$bin"
   set +e
-  "${xrun[@]}" mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" InstantCleanerPro.Tests.dll -noshadow -noappdomain | tee "$sandbox/test.log"
+  "${xrun[@]}" mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" InstantCleanerPro.Tests.dll -noshadow -noappdomain "$@" | tee "$sandbox/test.log"
   rc=${PIPESTATUS[0]}
   sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$sandbox/test.log" | tail -1 |
     while read -r total errors failed skipped; do echo "$((total - failed - skipped)) passed, $((failed + errors)) failed, $skipped skipped"; done
