@@ -78,6 +78,7 @@ Partial Class AeroWizardShredDetailsPage
         Me.Controls.Add(Me.btnAddFiles)
         Me.Controls.Add(Me.btnAddFolder)
         Me.Controls.Add(Me.btnRemove)
+        Me.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
         Me.Name = "AeroWizardShredDetailsPage"
         Me.Size = New System.Drawing.Size(560, 185)
         Me.Title = "Which files and folders do you want to shred?"

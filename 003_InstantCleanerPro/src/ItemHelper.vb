@@ -257,32 +257,36 @@ Friend Class ItemHelper
    End Sub
 
    ''' <summary>
-   ''' Reads the URL cache: every file of the folder ICP_URLCACHE names is one entry, its first
-   ''' line the entry's name (see the native stand-in). Cookies are the "Cookie:" entries, visited
-   ''' URLs the "Visited:" ones, the cache all others.
+   ''' Walks the WinINet URL cache: cookies are the "Cookie:" entries, visited URLs the "Visited:"
+   ''' ones, the cache all others.
    ''' </summary>
    Public Shared Sub GetInternetExplorerCacheItems(ByVal list As BasicItemList, ByVal cookies As Boolean, ByVal visitedUrls As Boolean)
+      Const bufferSize As Integer = 65536
+      Dim buffer As IntPtr = Marshal.AllocHGlobal(bufferSize)
       Try
-         Dim folder As String = Environment.GetEnvironmentVariable("ICP_URLCACHE")
-         If folder Is Nothing OrElse Not Directory.Exists(folder) Then Return
-         For Each fileName As String In Directory.GetFiles(folder)
-            Dim name As String
-            Using reader As New StreamReader(fileName)
-               name = reader.ReadLine()
-            End Using
-            If name Is Nothing Then Continue For
+         Dim size As Integer = bufferSize
+         Dim handle As IntPtr = NativeMethods.FindFirstUrlCacheEntry(Nothing, buffer, size)
+         If handle.Equals(IntPtr.Zero) Then Return
+         Do
+            Dim entry As NativeMethods.INTERNET_CACHE_ENTRY_INFO = CType(Marshal.PtrToStructure(buffer, GetType(NativeMethods.INTERNET_CACHE_ENTRY_INFO)), NativeMethods.INTERNET_CACHE_ENTRY_INFO)
+            Dim name As String = Marshal.PtrToStringAuto(entry.lpszSourceUrlName)
+            Dim localFile As String = Marshal.PtrToStringAuto(entry.lpszLocalFileName)
+            Dim entrySize As Long = (CLng(entry.dwSizeHigh) << 32) Or (entry.dwSizeLow And &HFFFFFFFFL)
             Dim isCookie As Boolean = name.StartsWith(Constants.CookieStringPrefix)
             Dim isVisited As Boolean = name.StartsWith(Constants.UrlStringPrefix)
-            Dim size As Long = New FileInfo(fileName).Length
             If cookies Then
-               If isCookie Then Found(list, New InternetExplorerCookieItem(name, fileName, size, ItemCategories.InternetExplorerCookies))
+               If isCookie Then Found(list, New InternetExplorerCookieItem(name, localFile, entrySize, ItemCategories.InternetExplorerCookies))
             ElseIf visitedUrls Then
-               If isVisited Then Found(list, New InternetExplorerCacheItem(name, fileName, size, ItemCategories.InternetExplorerVisitedURLs))
+               If isVisited Then Found(list, New InternetExplorerCacheItem(name, localFile, entrySize, ItemCategories.InternetExplorerVisitedURLs))
             ElseIf Not isCookie AndAlso Not isVisited Then
-               Found(list, New InternetExplorerCacheItem(name, fileName, size, ItemCategories.InternetExplorerCache))
+               Found(list, New InternetExplorerCacheItem(name, localFile, entrySize, ItemCategories.InternetExplorerCache))
             End If
-         Next
+            size = bufferSize
+         Loop While NativeMethods.FindNextUrlCacheEntry(handle, buffer, size)
+         NativeMethods.FindCloseUrlCache(handle)
       Catch
+      Finally
+         Marshal.FreeHGlobal(buffer)
       End Try
    End Sub
 

@@ -80,6 +80,18 @@ Friend Class NativeMethods
    Public Shared Function DeleteUrlCacheEntry(ByVal lpszUrlName As String) As Boolean
    End Function
 
+   <DllImport("wininet", CharSet:=CharSet.Auto, SetLastError:=True)> _
+   Public Shared Function FindFirstUrlCacheEntry(ByVal lpszUrlSearchPattern As String, ByVal lpFirstCacheEntryInfo As IntPtr, ByRef lpcbCacheEntryInfo As Integer) As IntPtr
+   End Function
+
+   <DllImport("wininet", CharSet:=CharSet.Auto, SetLastError:=True)> _
+   Public Shared Function FindNextUrlCacheEntry(ByVal hEnumHandle As IntPtr, ByVal lpNextCacheEntryInfo As IntPtr, ByRef lpcbCacheEntryInfo As Integer) As Boolean
+   End Function
+
+   <DllImport("wininet", SetLastError:=True)> _
+   Public Shared Function FindCloseUrlCache(ByVal hEnumHandle As IntPtr) As Boolean
+   End Function
+
    <DllImport("advapi32", CharSet:=CharSet.Auto, SetLastError:=True)> _
    Public Shared Function CredDelete(ByVal target As String, ByVal type As Integer, ByVal flags As Integer) As Boolean
    End Function
@@ -179,6 +191,21 @@ Friend Class NativeMethods
       Public cbSize As Integer
       Public i64Size As Long
       Public i64NumItems As Long
+   End Structure
+
+   ''' <summary>
+   ''' The leading members of INTERNET_CACHE_ENTRY_INFO, all that the URL-cache scan reads.
+   ''' </summary>
+   <StructLayout(LayoutKind.Sequential)> _
+   Public Structure INTERNET_CACHE_ENTRY_INFO
+      Public dwStructSize As Integer
+      Public lpszSourceUrlName As IntPtr
+      Public lpszLocalFileName As IntPtr
+      Public CacheEntryType As Integer
+      Public dwUseCount As Integer
+      Public dwHitRate As Integer
+      Public dwSizeLow As Integer
+      Public dwSizeHigh As Integer
    End Structure
 
    ''' <summary>

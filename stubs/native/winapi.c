@@ -13,7 +13,7 @@
  * - Recycle bin: the XDG home trash, $XDG_DATA_HOME/Trash (default ~/.local/share/Trash), with
  *   files/ and info/. It is the bin of the root "/" (and of NULL or "" = all bins); other roots
  *   have an empty bin. Items = entries directly in files/, size = bytes of all files under it.
- * - URL cache (DeleteUrlCacheEntry): the folder named by ICP_URLCACHE. Every regular file
+ * - URL cache (FindFirst/NextUrlCacheEntry, DeleteUrlCacheEntry): the folder named by ICP_URLCACHE. Every regular file
  *   directly in it is one entry; its first line (UTF-8, up to '\n') is the entry's name, e.g.
  *   "Cookie:user@example.com/", "Visited: user@http://example.com/", "http://example.com/a.png";
  *   the file is the entry's local file and its length the entry's size.
@@ -402,6 +402,79 @@ static BOOL delete_by_first_line(const char *variable, const char *name)
 }
 
 BOOL DeleteUrlCacheEntry(const char *url) { return delete_by_first_line("ICP_URLCACHE", url); }
+
+/* The leading members of INTERNET_CACHE_ENTRY_INFO, all that the program reads; the two strings
+   follow it in the caller's buffer. */
+typedef struct {
+	unsigned int dwStructSize;
+	char *lpszSourceUrlName, *lpszLocalFileName;
+	unsigned int CacheEntryType, dwUseCount, dwHitRate, dwSizeLow, dwSizeHigh;
+} CACHE_ENTRY;
+
+struct url_enum { DIR *dir; char folder[4096]; };
+
+/* The next entry of the URL-cache folder; a buffer too small gets the size needed and the entry
+   is read again by the next call. */
+static BOOL next_url_entry(struct url_enum *en, CACHE_ENTRY *entry, unsigned int *size)
+{
+	char path[4096], *line = NULL;
+	size_t capacity = 0;
+	struct dirent *e;
+	long position = telldir(en->dir);
+	BOOL found = 0;
+	while (!found && (e = readdir(en->dir)) != NULL) {
+		struct stat st;
+		snprintf(path, sizeof path, "%s/%s", en->folder, e->d_name);
+		FILE *f = stat(path, &st) == 0 && S_ISREG(st.st_mode) ? fopen(path, "r") : NULL;
+		if (f == NULL) continue;
+		ssize_t n = getline(&line, &capacity, f);
+		fclose(f);
+		if (n <= 0) continue;
+		if (line[n - 1] == '\n') line[--n] = 0;
+		size_t need = sizeof *entry + n + 1 + strlen(path) + 1;
+		if (*size < need) {
+			*size = need;
+			seekdir(en->dir, position);
+			break;
+		}
+		memset(entry, 0, sizeof *entry);
+		entry->dwStructSize = sizeof *entry;
+		entry->lpszSourceUrlName = strcpy((char *)(entry + 1), line);
+		entry->lpszLocalFileName = strcpy(entry->lpszSourceUrlName + n + 1, path);
+		entry->dwSizeLow = (unsigned int)st.st_size;
+		entry->dwSizeHigh = (unsigned int)(st.st_size >> 32);
+		found = 1;
+	}
+	free(line);
+	return found;
+}
+
+BOOL FindCloseUrlCache(void *handle)
+{
+	struct url_enum *en = handle;
+	closedir(en->dir);
+	free(en);
+	return 1;
+}
+
+void *FindFirstUrlCacheEntry(const char *pattern, CACHE_ENTRY *entry, unsigned int *size)
+{
+	const char *folder = getenv("ICP_URLCACHE");
+	struct url_enum *en;
+	DIR *d;
+	if (folder == NULL || *folder == 0 || (d = opendir(folder)) == NULL) return NULL;
+	en = calloc(1, sizeof *en);
+	en->dir = d;
+	snprintf(en->folder, sizeof en->folder, "%s", folder);
+	if (next_url_entry(en, entry, size)) return en;
+	FindCloseUrlCache(en);
+	return NULL;
+}
+
+BOOL FindNextUrlCacheEntry(void *handle, CACHE_ENTRY *entry, unsigned int *size)
+{
+	return next_url_entry(handle, entry, size);
+}
 
 BOOL CredDelete(const char *target, int type, int flags)
 {

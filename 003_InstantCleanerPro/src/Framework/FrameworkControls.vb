@@ -62,9 +62,10 @@ Namespace Framework
             Invalidate()
         End Sub
 
+        ''' <summary>A disabled button gets no MouseLeave, so it drops its highlight here.</summary>
         Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
             MyBase.OnEnabledChanged(e)
-            Invalidate()
+            ButtonState = ControlState.Normal
         End Sub
 
         ''' <summary>The hover/pressed highlight behind the content.</summary>
@@ -194,9 +195,7 @@ Namespace Framework
             Select Case m_type
                 Case ButtonTypes.Title
                     Dim f As Form = FindForm()
-                    Using bold As New Font(Font, FontStyle.Bold)
-                        TextRenderer.DrawText(g, If(f Is Nothing, "", f.Text), bold, ClientRectangle, fore, TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix)
-                    End Using
+                    TextRenderer.DrawText(g, If(f Is Nothing, "", f.Text), Font, ClientRectangle, fore, TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix Or TextFormatFlags.EndEllipsis)
                 Case ButtonTypes.CaptionIcon
                     Using b As New SolidBrush(fore)
                         g.FillPolygon(b, New Point() {New Point(cx - 5, cy), New Point(cx + 3, cy - 6), New Point(cx + 3, cy + 6)})
@@ -218,6 +217,15 @@ Namespace Framework
 
         Public Sub New()
             BackColor = Color.White
+        End Sub
+
+        ''' <summary>
+        ''' The caption buttons keep their designed pixel sizes when the form scales to its font (as
+        ''' Mono does), so the form's SizeChanged handler centres the header buttons with their final
+        ''' sizes.
+        ''' </summary>
+        Protected Overrides Sub ScaleCore(ByVal dx As Single, ByVal dy As Single)
+            Size = New Size(CInt(Width * dx), CInt(Height * dy))
         End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
