@@ -16,8 +16,13 @@ dotnet build "$here/tests/InstantCleanerPro.Tests.vbproj" -c "$config" -nologo -
 sandbox=${ICP_SANDBOX:-$here/.sandbox}
 # The tests begin on a new machine: a fresh sandbox, so the trial starts with all its days and cleans.
 [ "$cmd" = test ] && rm -rf "$sandbox/test" && sandbox=$sandbox/test
-mkdir -p "$sandbox"/{home,ProgramData,registry,AppData/Roaming,AppData/Local,Windows/Temp,Temp,UrlCache,Credentials,PStore,Outlook,updates}
+mkdir -p "$sandbox"/{home,ProgramData,registry,AppData/Roaming,AppData/Local,Windows/Temp,Temp,UrlCache,Credentials,PStore,Outlook,updates,bin}
 sandbox=$(cd "$sandbox" && pwd)
+# Windows' regedit, which /FA and /-FA run to import their .reg file: the stand-in stubs/regedit.
+printf '#!/bin/sh\nexec mono "%s/regedit.exe" "$@"\n' "$bin" >"$sandbox/bin/regedit" && chmod +x "$sandbox/bin/regedit"
+export PATH=$sandbox/bin:$PATH
+# Mono's COM interop calls ole32 from mscorlib, where dllmap does not reach: the stand-in is found by name.
+export LD_LIBRARY_PATH=$bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
 export MONO_IOMAP=all HOME=$sandbox/home XDG_DATA_HOME=$sandbox/home/.local/share MONO_REGISTRY_PATH=$sandbox/registry
 export APPDATA=$sandbox/AppData/Roaming LOCALAPPDATA=$sandbox/AppData/Local WINDIR=$sandbox/Windows
 export AppData=$APPDATA LocalAppData=$LOCALAPPDATA WinDir=$WINDIR

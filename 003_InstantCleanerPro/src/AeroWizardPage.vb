@@ -9,6 +9,15 @@ Public Class AeroWizardPage
     Private m_usualSize As Size
     Friend m_wizard As AeroWizardContainer
 
+    ''' <summary>
+    ''' A page taller than the window (Options) scrolls. The pages whose designer sets no size (the
+    ''' progress pages) are laid out for 560 x 300, so their anchored controls stay on the page.
+    ''' </summary>
+    Public Sub New()
+        AutoScroll = True
+        Size = New Size(560, 300)
+    End Sub
+
     Public Property Title() As String
         Get
             Return m_title

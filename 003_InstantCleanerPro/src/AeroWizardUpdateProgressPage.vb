@@ -112,6 +112,7 @@ Friend Class AeroWizardUpdateProgressPage
             If knownFileSize Then UpdateProgressBar(pbStatus.Value + numRead)
         Loop While numRead > 0
         outFile.Close()
+        response.Close()
     End Sub
     Private Sub ThreadProcCheckForUpdates()
         Try

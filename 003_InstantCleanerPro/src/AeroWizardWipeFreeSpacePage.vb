@@ -51,7 +51,7 @@ Friend Class AeroWizardWipeFreeSpacePage
         Dim count As Integer
         Dim pt As Point
         Dim itemsCount As Integer, maxCount As Integer, verticalMargin As Integer
-        Dim systemRoot As String = Path.GetPathRoot(System.Environment.SystemDirectory)
+        Dim systemRoot As String = Path.GetPathRoot(Environment.ExpandEnvironmentVariables("%WinDir%"))
         count = 0
         pt = New Point(0, 0)
         verticalMargin = 13

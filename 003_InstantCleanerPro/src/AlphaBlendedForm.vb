@@ -365,7 +365,7 @@ Friend Class AlphaBlendedForm
 
 		If m_isAnimating = False AndAlso m_alreadyClosed = False Then
 			m_alreadyClosed = True
-			AnimateForm(m_originalBitmap, False)
+			AnimateForm(m_originalBitmap, False) : Close()
 		End If
 	End Sub
 

@@ -85,6 +85,7 @@ Friend Class frmNotify
             ' wizard.
             s_fDestroying = True
             s_frm.Close()
+            s_fDestroying = False
             s_frm = Nothing
         End If
     End Sub

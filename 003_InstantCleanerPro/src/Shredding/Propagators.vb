@@ -157,7 +157,7 @@ Namespace Shredding
    LastFileName = FileName
 
    Dim strLetters As System.Text.StringBuilder = New System.Text.StringBuilder()
-   Dim lastSlash As Integer = LastFileName.LastIndexOf("\"c)
+   Dim lastSlash As Integer = LastFileName.LastIndexOf(IO.Path.DirectorySeparatorChar)
    Dim strChars() As Char = FileName.ToCharArray()
 
    Dim i As Integer = 0
