@@ -21,15 +21,7 @@ Public Class ScanTests
    Private ReadOnly m_main As frmMain
 
    Public Sub New()
-      ' The tests begin behind the trial, which a first start records (reading it before would end it).
-      If Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")?.GetValue("ScanPrefsData") Is Nothing Then
-         ' Mono caches a key once read: drop ours so the program's writes are seen.
-         Registry.CurrentUser.DeleteSubKeyTree("Software\InstantCleaner Pro", False)
-         Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe") & """") With {.UseShellExecute = False})
-            Assert.True(WaitFor(Function() Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")?.GetValue("ScanPrefsData") IsNot Nothing))
-            program.Kill()
-         End Using
-      End If
+      EnsureFirstStart()
 
       File.WriteAllBytes(Path.Combine(m_temp, "t4-a.tmp"), New Byte(1535) {})
       File.WriteAllBytes(Path.Combine(m_temp, "t4-keep.tmp"), New Byte(511) {})
@@ -203,6 +195,22 @@ Public Class ScanTests
       Assert.Equal(New String() {"# Netscape HTTP Cookie File", ".keep.example"}, File.ReadAllLines(Path.Combine(m_profile, "cookies.txt")).Select(Function(l) l.Split(ControlChars.Tab)(0)).ToArray())
       Assert.Equal(0, SQLiteHelper.Select(Path.Combine(m_profile, "places.sqlite"), "moz_places", "id").Rows.Count)
       Assert.DoesNotContain("setup.exe", File.ReadAllText(Path.Combine(m_profile, "downloads.rdf")))
+   End Sub
+
+   <Fact>
+   Public Sub TheCleanHotkeyErasesTheRememberedCategoriesByItself()
+      Settings.WriteString(Settings.RememberScanPrefs, "cbTemp")
+      Dim cleans As Integer = Settings.CleansRemaining
+
+      ' WM_HOTKEY with the id of the global "Clean" hotkey, as Windows sends it.
+      Dim hotkey As Message = Message.Create(m_main.Handle, 786, New IntPtr(4098), IntPtr.Zero)
+      GetType(frmMain).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m_main, New Object() {hotkey})
+
+      Assert.True(WaitFor(Function() Not m_main.wizard.IsAutomated))
+      Assert.IsType(Of AeroWizardWelcomePage)(m_main.wizard.Page)
+      Assert.Equal(cleans - 1, Settings.CleansRemaining)
+      Assert.False(File.Exists(Path.Combine(m_temp, "t4-keep.tmp")))
+      Assert.True(File.Exists(Path.Combine(m_winTemp, "t4-win.log")))
    End Sub
 
    <Fact>

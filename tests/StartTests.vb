@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Microsoft.Win32
 Imports Xunit
 
@@ -8,14 +7,7 @@ Public Class StartTests
       Registry.CurrentUser.DeleteSubKeyTree("Software\InstantCleaner Pro", False)
       Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\{2395B1D6-B846-4982-AA3E-16CB21C8ECF0}", False)
 
-      Dim exe As String = Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe")
-      Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False})
-         Try
-            Assert.True(WaitFor(Function() Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")?.GetValue("ScanPrefsData") IsNot Nothing))
-         Finally
-            program.Kill()
-         End Try
-      End Using
+      StartProgramUntil("", AddressOf TrialRecorded)
 
       Assert.Equal(7, Settings.DaysRemaining)
       Assert.Equal(14, Settings.CleansRemaining)

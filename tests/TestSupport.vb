@@ -1,3 +1,5 @@
+Imports System.IO
+Imports Microsoft.Win32
 Imports Xunit
 
 ' The pages are Windows Forms controls driven from one message loop, so the tests run one at a time.
@@ -14,4 +16,31 @@ Friend Module TestSupport
       Loop
       Return True
    End Function
+
+   ''' <summary>Starts the built program with the arguments and ends it once done holds.</summary>
+   Public Sub StartProgramUntil(ByVal args As String, ByVal done As Func(Of Boolean))
+      Dim exe As String = Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe")
+      Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False})
+         Try
+            Assert.True(WaitFor(done), args)
+         Finally
+            program.Kill()
+         End Try
+      End Using
+   End Sub
+
+   ''' <summary>
+   ''' Whether a first start recorded the trial. The key is closed each time: Mono keeps the values
+   ''' of a key that stays open, and would not see the program's writes.
+   ''' </summary>
+   Public Function TrialRecorded() As Boolean
+      Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")
+         Return key IsNot Nothing AndAlso key.GetValue("ScanPrefsData") IsNot Nothing
+      End Using
+   End Function
+
+   ''' <summary>The tests begin behind the trial, which the program's first start records.</summary>
+   Public Sub EnsureFirstStart()
+      If Not TrialRecorded() Then StartProgramUntil("", AddressOf TrialRecorded)
+   End Sub
 End Module

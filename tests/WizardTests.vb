@@ -185,15 +185,4 @@ Public Class WizardTests
          Return run.GetValue("InstantCleanerPro")
       End Using
    End Function
-
-   Private Shared Sub StartProgramUntil(ByVal args As String, ByVal done As Func(Of Boolean))
-      Dim exe As String = Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe")
-      Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False})
-         Try
-            Assert.True(WaitFor(done), args)
-         Finally
-            program.Kill()
-         End Try
-      End Using
-   End Sub
 End Class

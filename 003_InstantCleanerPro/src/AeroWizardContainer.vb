@@ -114,8 +114,8 @@ Public Class AeroWizardContainer
     End Sub
 
     ''' <summary>
-    ''' The state events go out before the page's Reload, so what Reload pushes wins; PageChanged
-    ''' goes out after it (the page is filled by then) unless Reload already moved on.
+    ''' The state events and PageChanged go out before the page's Reload, so what Reload pushes
+    ''' wins, and a handler that navigates elsewhere (frmMain's reset) is not undone.
     ''' </summary>
     Private Sub Navigate(ByVal page As AeroWizardPage, ByVal keepOld As Boolean)
         Dim old As AeroWizardPage = m_page
@@ -137,8 +137,11 @@ Public Class AeroWizardContainer
         RaiseEvent CanGoForwardChanged(page.CanGoForward)
         RaiseEvent ForwardButtonNecessaryChanged(page.ForwardButtonNecessary AndAlso page.CanGoForward)
 
+        RaiseEvent PageChanged(page)
+        If page IsNot m_page Then Exit Sub
         page.DoReload()
-        If page Is m_page Then RaiseEvent PageChanged(page)
+        ' An automated run (scheduled scan, "Clean" hotkey, update check) goes on by itself.
+        If m_isAutomated AndAlso page Is m_page Then GoForward()
     End Sub
 
     ''' <summary>The wizard starts on the welcome page when nobody gave it one before it is shown.</summary>

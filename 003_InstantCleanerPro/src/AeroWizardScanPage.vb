@@ -217,15 +217,6 @@ Partial Friend Class AeroWizardScanPage
         Return New AeroWizardScanProgressPage(alChecked, dict, dictControls)
     End Function
 
-    Public Overrides Sub Reload()
-        ' A scheduled scan or the global hotkey goes on with the remembered choices.
-        If IsFirstTime AndAlso Wizard.IsAutomated Then
-            Wizard.GoForward()
-        End If
-
-        MyBase.Reload()
-    End Sub
-
     Public Overrides ReadOnly Property ForwardButtonNecessary() As Boolean
         Get
             Return GetCheckedCategories().Count > 0

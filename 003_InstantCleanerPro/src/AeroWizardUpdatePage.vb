@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Shows the result of the update check: its error, "up to date", or the newer updates to select.
-''' Next downloads the selected ones; an automated check goes on by itself, and with the Notify
-''' method it stops at the update notifier instead.
+''' Next downloads the selected ones; in an automated check with the Notify method it stops at the
+''' update notifier instead.
 ''' </summary>
 Friend Class AeroWizardUpdatePage
    Inherits AeroWizardPage
@@ -21,12 +21,6 @@ Friend Class AeroWizardUpdatePage
          If clbUpdates.Items.Count = 0 Then lblStatus.Text = "Instant Cleaner Pro is up to date."
       End If
       clbUpdates.Visible = clbUpdates.Items.Count > 0
-   End Sub
-
-   Public Overrides Sub Reload()
-      ' After the container has announced this page, so the notifier is not closed by PageChanged.
-      If Wizard.IsAutomated AndAlso CanGoForward Then BeginInvoke(New MethodInvoker(AddressOf Wizard.GoForward))
-      MyBase.Reload()
    End Sub
 
    Public Overrides Function GetNextPage() As AeroWizardPage
