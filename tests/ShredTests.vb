@@ -28,29 +28,14 @@ Public Class ShredTests
       Return fileName
    End Function
 
-   ''' <summary>
-   ''' The trial begins with the program's first start, as a user's does: it is started once when
-   ''' the sandbox has no trial yet.
-   ''' </summary>
-   Private Shared Sub EnsureFirstStart()
-      If Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")?.GetValue("ScanPrefsData") IsNot Nothing Then Return
-      Registry.CurrentUser.DeleteSubKeyTree("Software\InstantCleaner Pro", False)
-      Dim exe As String = Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe")
-      Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False})
-         Try
-            Assert.True(WaitFor(Function() Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")?.GetValue("ScanPrefsData") IsNot Nothing))
-         Finally
-            program.Kill()
-         End Try
-      End Using
-   End Sub
-
    <Fact>
    Public Sub TaskPageShredsFilesAndAFolderWithTheMethodOfTheOptions()
       EnsureFirstStart()
+      Assert.True(Settings.CanTry, "The trial has ended in this sandbox.")
       Dim a As String = NewFile("a.doc", 100000)
       Dim b As String = NewFile("b.txt", 70000)
-      Dim folder As String = Path.GetDirectoryName(NewFile("folder\sub\c.bin", 80000))
+      Dim folder As String = Path.Combine(m_folder, "folder")
+      NewFile(Path.Combine("folder", "sub", "c.bin"), 80000)
       Dim oldMethod As Integer = Settings.ShredderMethod
       Settings.ShredderMethod = ShredderType.NSA
       Dim frm As New frmMain
@@ -59,7 +44,7 @@ Public Class ShredTests
          frm.wizard.GoForward()
          DirectCast(frm.wizard.Page, AeroWizardTaskPage).btnShred.PerformClick()
          Assert.IsType(Of AeroWizardWelcomeShredPage)(frm.wizard.Page)
-         InterProcessHelper.SetSelectedFiles(New String() {a, b, Path.Combine(m_folder, "folder")})
+         InterProcessHelper.SetSelectedFiles(New String() {a, b, folder})
          frm.wizard.GoForward()
          Assert.Equal(3, DirectCast(frm.wizard.Page, AeroWizardShredDetailsPage).lvItems.Items.Count)
 
@@ -71,7 +56,7 @@ Public Class ShredTests
 
          Assert.Contains("Erasing file... Pass 7 of 7: 66%...", texts)
          Assert.Equal("The task has been completed", frm.wizard.Page.Title)
-         Assert.False(File.Exists(a) OrElse File.Exists(b) OrElse Directory.Exists(Path.Combine(m_folder, "folder")))
+         Assert.False(File.Exists(a) OrElse File.Exists(b) OrElse Directory.Exists(folder))
          Assert.Empty(Directory.GetFileSystemEntries(m_folder))
       Finally
          frm.Dispose()
@@ -128,14 +113,18 @@ Public Class ShredTests
          Assert.Equal(1, Shredder.FilesQueued)
       End Using
       Assert.True(File.Exists(locked))
-      Assert.Equal("1", Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro\Queue").GetValue(locked))
+      Using queue As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro\Queue")
+         Assert.Equal("1", queue.GetValue(locked))
+      End Using
 
       Program.isBackground = True
       Dim frm As New frmMain
       Try
          frm.ShowDialogEx(True, False)
          Assert.False(File.Exists(locked))
-         Assert.Null(Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro\Queue").GetValue(locked))
+         Using queue As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro\Queue")
+            Assert.Empty(queue.GetValueNames())
+         End Using
       Finally
          frm.Dispose()
          Program.isBackground = False
@@ -227,6 +216,7 @@ Public Class ShredTests
    <Fact>
    Public Sub ShutdownWhenCompletedEndsInTheCountdownWhoseShutdownIsOnlyRecorded()
       EnsureFirstStart()
+      Assert.True(Settings.CanTry, "The trial has ended in this sandbox.")
       Dim log As String = Environment.GetEnvironmentVariable("ICP_SHUTDOWN_LOG")
       File.Delete(log)
       Dim list As New BasicItemList
