@@ -75,10 +75,6 @@ Public Class ScanTests
       Registry.CurrentUser.DeleteSubKeyTree(TypedURLs, False)
    End Sub
 
-   ''' <summary>Raises a control's Click as a mouse click does (the header buttons are plain controls).</summary>
-   Private Shared Sub Click(ByVal c As Control)
-      GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
-   End Sub
 
    ''' <summary>Scan Now with only the named category boxes checked, then Next; waits for the results.</summary>
    Private Function Scan(ByVal ParamArray names As String()) As AeroWizardScanResultsPage

@@ -17,6 +17,13 @@ Friend Module TestSupport
       Return True
    End Function
 
+   ''' <summary>A user's click: only on a button that is shown and enabled.</summary>
+   Public Sub Click(ByVal c As Control)
+      Assert.True(c.Visible AndAlso c.Enabled, c.Name & " cannot be clicked")
+      GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+      Application.DoEvents()
+   End Sub
+
    ''' <summary>Starts the built program with the arguments and ends it once done holds.</summary>
    Public Sub StartProgramUntil(ByVal args As String, ByVal done As Func(Of Boolean))
       Dim exe As String = Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe")

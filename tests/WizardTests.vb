@@ -173,12 +173,6 @@ Public Class WizardTests
       Return page.RectangleToClient(page.tbGlobalKey.RectangleToScreen(page.tbGlobalKey.ClientRectangle))
    End Function
 
-   ''' <summary>A user's click: only on a button that is shown and enabled.</summary>
-   Private Shared Sub Click(ByVal c As Control)
-      Assert.True(c.Visible AndAlso c.Enabled, c.Name & " cannot be clicked")
-      GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
-      Application.DoEvents()
-   End Sub
 
    Private Shared Function RunValue() As Object
       Using run As RegistryKey = Registry.CurrentUser.OpenSubKey(RunKey)
