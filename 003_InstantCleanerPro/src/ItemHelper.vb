@@ -15,15 +15,6 @@ Friend Class ItemHelper
 
 #Region "Helpers"
 
-   ''' <summary>
-   ''' Expands the %Variables% of a Windows location and turns its backslashes into this system's
-   ''' separator. Windows ignores the case of variable names; elsewhere they are set in capitals.
-   ''' </summary>
-   Private Shared Function LocalPath(ByVal location As String) As String
-      location = Regex.Replace(location, "%(\w+)%", Function(m) If(Environment.GetEnvironmentVariable(m.Groups(1).Value.ToUpperInvariant()), m.Value))
-      Return location.Replace("\"c, Path.DirectorySeparatorChar)
-   End Function
-
    Private Shared Sub Found(ByVal list As BasicItemList, ByVal item As BasicItem)
       list.Add(item)
       Statistics.FilesDetected += 1
@@ -88,7 +79,7 @@ Friend Class ItemHelper
    ''' </summary>
    Private Shared Function FireFoxFiles(ByVal root As String, ByVal name As String) As ArrayList
       Dim files As New ArrayList
-      Dim profiles As String = LocalPath(root & "\" & Constants.FireFoxDirFormat)
+      Dim profiles As String = Environment.ExpandEnvironmentVariables(root & "\" & Constants.FireFoxDirFormat)
       If Directory.Exists(profiles) Then
          For Each profile As String In Directory.GetDirectories(profiles)
             Dim fileName As String = Path.Combine(profile, name)
@@ -131,7 +122,7 @@ Friend Class ItemHelper
             Next
             key.Close()
          End If
-         AddFolderEntries(list, LocalPath("%AppData%\Microsoft\Windows\Recent"), ItemCategories.Documents)
+         AddFolderEntries(list, Environment.ExpandEnvironmentVariables("%AppData%\Microsoft\Windows\Recent"), ItemCategories.Documents)
       Catch
       End Try
    End Sub
@@ -171,14 +162,14 @@ Friend Class ItemHelper
 
    Public Shared Sub GetWindowsTemporaryItems(ByVal list As BasicItemList)
       Try
-         AddFolderEntries(list, LocalPath(Constants.WinTempPath), ItemCategories.WindowsTemp)
+         AddFolderEntries(list, Environment.ExpandEnvironmentVariables(Constants.WinTempPath), ItemCategories.WindowsTemp)
       Catch
       End Try
    End Sub
 
    Public Shared Sub GetTemporaryItems(ByVal list As BasicItemList)
       Try
-         AddFolderEntries(list, LocalPath("%TEMP%"), ItemCategories.Temp)
+         AddFolderEntries(list, Environment.ExpandEnvironmentVariables("%TEMP%"), ItemCategories.Temp)
       Catch
       End Try
    End Sub
@@ -239,8 +230,8 @@ Friend Class ItemHelper
    ''' </summary>
    Public Shared Sub GetMediaPlayerListItems(ByVal list As BasicItemList)
       Try
-         AddFolderEntries(list, LocalPath("%LocalAppData%\" & Constants.MediaPlayerLocalAppDataFormat), ItemCategories.MediaPlayerLists)
-         AddFolderEntries(list, LocalPath("%ProgramData%\" & Constants.MediaPlayerCommonAppDataFormat), ItemCategories.MediaPlayerLists)
+         AddFolderEntries(list, Environment.ExpandEnvironmentVariables("%LocalAppData%\" & Constants.MediaPlayerLocalAppDataFormat), ItemCategories.MediaPlayerLists)
+         AddFolderEntries(list, Environment.ExpandEnvironmentVariables("%ProgramData%\" & Constants.MediaPlayerCommonAppDataFormat), ItemCategories.MediaPlayerLists)
       Catch
       End Try
    End Sub
