@@ -130,7 +130,8 @@ Public Class ExtensionTests
       Dim main As New frmMain
       Try
          main.Show()
-         main.wizard.Page = New AeroWizardOptionsPage
+         Click(main.btnCleanNow)
+         Click(main.btnOptions)
          Dim lv As ListView = CType(main.wizard.Page, AeroWizardOptionsPage).pnlExt.lvExtensions
          Assert.Equal(7, lv.Items.Count)
          For Each lvi As ListViewItem In lv.Items
@@ -141,9 +142,11 @@ Public Class ExtensionTests
          CType(main.wizard.Page, AeroWizardOptionsPage).pnlExt.btnUninstall.PerformClick()
          main.wizard.GoForward()
 
-         ' Saved (back on the page Options came from): Yahoo's category is gone at once; the marked
-         ' DLL is not loaded and goes at the next start.
-         Assert.IsType(Of AeroWizardWelcomePage)(main.wizard.Page)
+         ' Saved: Yahoo's category is gone at once, so the scan page Options came from is not shown
+         ' again and the next Scan Now does not offer it; the marked DLL is not loaded and goes at
+         ' the next start.
+         Click(DirectCast(main.wizard.Page, AeroWizardTaskPage).btnScan)
+         Assert.DoesNotContain(DirectCast(main.wizard.Page, AeroWizardScanPage).pnlSections.Controls.OfType(Of CheckBox), Function(c) c.Text = "&Yahoo Toolbar")
          Assert.Null(Category("&Yahoo Toolbar"))
          Assert.Equal(2, Section("&Toolbar History").Categories.Count)
          Assert.True(File.Exists(copy))

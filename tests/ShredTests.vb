@@ -48,6 +48,8 @@ Public Class ShredTests
          frm.wizard.GoForward()
          Assert.Equal(3, DirectCast(frm.wizard.Page, AeroWizardShredDetailsPage).lvItems.Items.Count)
 
+         ' A listed file deleted by other means before Next is left out; the others are shredded.
+         File.Delete(b)
          frm.wizard.GoForward()
          Dim progress As AeroWizardDeletionProgressPage = DirectCast(frm.wizard.Page, AeroWizardDeletionProgressPage)
          Dim texts As New List(Of String)

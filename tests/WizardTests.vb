@@ -62,6 +62,7 @@ Public Class WizardTests
    Public Sub OptionsSavedByNextShowTheSavedValuesWhenReopened()
       Dim f As frmMain = StartMain()
       Try
+         Click(f.btnCleanNow)
          Click(f.btnOptions)
          Dim page As AeroWizardOptionsPage = Assert.IsType(Of AeroWizardOptionsPage)(f.wizard.Page)
          Assert.True(page.awspSched.ContentVisible)
@@ -79,9 +80,11 @@ Public Class WizardTests
          Click(page.awspSched.pnlToggle.btnToggle)
          Assert.False(page.awspSched.ContentVisible)
 
-         ' Saved, the wizard goes back to where Options was opened from.
+         ' Saved, the wizard goes back to where Options was opened from, whose logos outlive the
+         ' plug-ins' reload.
          Click(f.btnNext)
-         Assert.IsType(Of AeroWizardWelcomePage)(f.wizard.Page)
+         Dim scan As AeroWizardScanPage = Assert.IsType(Of AeroWizardScanPage)(f.wizard.Page)
+         Assert.All(scan.pnlSections.Controls.OfType(Of PictureBox), Sub(pb) Assert.True(pb.Image.Width > 0))
 
          Click(f.btnOptions)
          page = Assert.IsType(Of AeroWizardOptionsPage)(f.wizard.Page)

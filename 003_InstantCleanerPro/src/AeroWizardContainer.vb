@@ -97,6 +97,11 @@ Public Class AeroWizardContainer
         Navigate(page, False)
     End Sub
 
+    ''' <summary>Forgets the pages kept for Back.</summary>
+    Public Sub ClearHistory()
+        m_history.Clear()
+    End Sub
+
     Public Sub ForceClose()
         RaiseEvent RequestedClose(True)
     End Sub

@@ -32,8 +32,12 @@ Friend Class AeroWizardExtensionsControl
             info.Uninstalling = lvi.SubItems(2).Text.Length > 0
             Settings.WriteExtensionInfo(info)
         Next
-        ' A plug-in switched on or off brings or takes away its categories at once.
-        If changed Then ExtensionSupport.LoadExtensions()
+        ' A plug-in switched on or off brings or takes away its categories at once. The pages kept
+        ' for Back show the old ones, so Options goes on to the task page instead.
+        If changed Then
+            ExtensionSupport.LoadExtensions()
+            AeroWizardContainer.GlobalInstance.ClearHistory()
+        End If
     End Sub
 
     Private Sub OnUninstallClicked(ByVal sender As Object, ByVal e As EventArgs) Handles btnUninstall.Click

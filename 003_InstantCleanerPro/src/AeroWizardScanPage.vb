@@ -99,13 +99,15 @@ Partial Friend Class AeroWizardScanPage
         Dim top As Integer = m_nTop
         Dim cb As CheckBox = NewCheckBox(section.Name, 88, 240)
         cb.Font = New Font(Font, FontStyle.Bold)
-        cb.Tag = section
+        ' The page's own section with a copy of the logo, for this page and the results page:
+        ' Options reloads the plug-ins, whose Destroy disposes theirs, then goes back to either.
+        cb.Tag = New ScanSection(section.Name) With {.Logo = New Bitmap(section.Logo)}
 
         Dim pb As New PictureBox
         pb.Location = New Point(8, top)
         pb.Size = New Size(72, 72)
         pb.SizeMode = PictureBoxSizeMode.Zoom
-        pb.Image = section.Logo
+        pb.Image = CType(cb.Tag, ScanSection).Logo
         pb.Tag = cb
         pb.Cursor = Cursors.Hand
         toolTip.SetToolTip(pb, "Click to choose the categories...")

@@ -76,7 +76,9 @@ Friend Class AeroWizardShredDetailsPage
         If Settings.IsRegistered OrElse Settings.CanTry Then
             Dim list As New BasicItemList
             For Each lvi As ListViewItem In lvItems.Items
-                list.Add(New FileItem(lvi.Text, ItemCategories.ShreddedFiles))
+                ' A path shredded already (Back after a shred) or deleted since is left out, as
+                ' AddPaths leaves it out.
+                If File.Exists(lvi.Text) OrElse Directory.Exists(lvi.Text) Then list.Add(New FileItem(lvi.Text, ItemCategories.ShreddedFiles))
             Next
             Return New AeroWizardDeletionProgressPage(list, True)
         End If

@@ -23,7 +23,14 @@ Friend Class Logger
       End SyncLock
    End Sub
 
+   ''' <summary>Opens the log with the system's program for it; where there is none, says so, as Helper.OpenPage does.</summary>
    Public Shared Sub OpenLogFile()
-      If File.Exists(LogFilePath) Then Process.Start(LogFilePath)
+      If Not File.Exists(LogFilePath) Then Return
+      Try
+         Process.Start(LogFilePath)
+      Catch
+         MessageBox.Show("Unable to open the log file " & LogFilePath, "Instant Cleaner Pro", _
+            MessageBoxButtons.OK, MessageBoxIcon.Warning)
+      End Try
    End Sub
 End Class
