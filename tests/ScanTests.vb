@@ -210,6 +210,28 @@ Public Class ScanTests
    End Sub
 
    <Fact>
+   Public Sub WithTheTrialsCleansUsedUpNextShowsThePurchasePanelAndErasesNothing()
+      Try
+         ' Each erase uses one of the trial's cleans.
+         Do While Settings.CleansRemaining > 0
+            m_main.wizard.Page = New AeroWizardDeletionProgressPage(New BasicItemList, False)
+            Assert.True(WaitFor(Function() TypeOf m_main.wizard.Page Is AeroWizardFinishPage))
+         Loop
+         ' Without the confirmation, so a trial that went on would erase at once.
+         Settings.WriteInteger(Settings.ShowConfirmationDialog, 2)
+         Dim page As AeroWizardScanResultsPage = Scan("cbTemp")
+         Click(m_main.btnNext)
+         Assert.Same(page, m_main.wizard.Page)
+         Assert.True(page.pnlInfo.Visible)
+         Assert.True(File.Exists(Path.Combine(m_temp, "t4-a.tmp")))
+      Finally
+         ' A new trial for the later tests.
+         NewMachine()
+         EnsureFirstStart()
+      End Try
+   End Sub
+
+   <Fact>
    Public Sub AnExclusionKeepsTheItemsOfItsKindThatMeetItsCondition()
       ExclusionInfo.SetExclusionInformation(New ExclusionInfo() {
          New ExclusionInfo With {.Category = ExclusionType.Reg, .Condition = 0},

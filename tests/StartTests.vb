@@ -1,11 +1,9 @@
-Imports Microsoft.Win32
 Imports Xunit
 
 Public Class StartTests
    <Fact>
    Public Sub FirstStartRecordsTheTrialThatAboutReports()
-      Registry.CurrentUser.DeleteSubKeyTree("Software\InstantCleaner Pro", False)
-      Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\{2395B1D6-B846-4982-AA3E-16CB21C8ECF0}", False)
+      NewMachine()
 
       StartProgramUntil("", AddressOf TrialRecorded)
 

@@ -46,6 +46,17 @@ Friend Module TestSupport
       End Using
    End Function
 
+   ''' <summary>
+   ''' A new machine: the program's keys are gone, so its next start records a new trial. Mono writes
+   ''' a changed key 3 s after the change, so this waits first: a later write of this process's
+   ''' values would bring the old trial back over the new one.
+   ''' </summary>
+   Public Sub NewMachine()
+      Threading.Thread.Sleep(3500)
+      Registry.CurrentUser.DeleteSubKeyTree("Software\InstantCleaner Pro", False)
+      Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\{2395B1D6-B846-4982-AA3E-16CB21C8ECF0}", False)
+   End Sub
+
    ''' <summary>The tests begin behind the trial, which the program's first start records.</summary>
    Public Sub EnsureFirstStart()
       If Not TrialRecorded() Then StartProgramUntil("", AddressOf TrialRecorded)

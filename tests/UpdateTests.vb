@@ -144,9 +144,8 @@ Public Class UpdateTests
 
    <Fact>
    Public Sub AMajorUpdateIsDownloadedAndItsInstallerStartedAndTheProgramCloses()
-      ' Any .NET program stands in for the installer (Mono starts it); this one ends at once, as it
-      ' has no port argument.
-      File.Copy(Path.Combine(Settings.ApplicationDirectory, "UpdateServer.exe"), Path.Combine(m_updates, "Setup.exe"))
+      ' The installer's stand-in (Mono starts a .NET program) records its arguments in Setup.exe.log beside the download.
+      File.Copy(Path.Combine(Settings.ApplicationDirectory, "Installer.exe"), Path.Combine(m_updates, "Setup.exe"))
       Feed("<program name=""Instant Cleaner Pro"" version=""99.0.0.0""><file>http://www.updates.example/history/updates/Setup.exe</file></program>")
       Dim closed As Boolean = False
       AddHandler m_wizard.RequestedClose, Sub(force) closed = force
@@ -154,5 +153,7 @@ Public Class UpdateTests
       Assert.Equal("Instant Cleaner Pro 99.0.0.0", Assert.Single(page.clbUpdates.Items).ToString())
       m_wizard.GoForward()
       Assert.True(WaitFor(Function() closed))
+      Dim log As Func(Of String) = Function() Directory.GetFiles(Path.GetTempPath(), "Setup.exe.log", SearchOption.AllDirectories).Select(AddressOf File.ReadAllText).FirstOrDefault()
+      Assert.True(WaitFor(Function() log() = "/SILENT"), log())
    End Sub
 End Class
