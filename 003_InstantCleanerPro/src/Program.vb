@@ -13,7 +13,7 @@ Class Program
 
     Private Const guidApp As String = "Software\Classes\{2395B1D6-B846-4982-AA3E-16CB21C8ECF0}"
     Private Shared s_bFrmIsClosed As Boolean = False
-    Public Declare Auto Function FindWindow Lib "User32" Alias "FindWindow" (ByVal lpszClass As String, ByVal lpszWindow As String) As IntPtr
+    Public Declare Auto Function FindWindow Lib "User32" Alias "FindWindow" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpszClass As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpszWindow As String) As IntPtr
 
     Private Shared ac As New ApplicationContext()
 
