@@ -16,7 +16,7 @@ dotnet build "$here/tests/InstantCleanerPro.Tests.vbproj" -c "$config" -nologo -
 sandbox=${ICP_SANDBOX:-$here/.sandbox}
 # The tests begin on a new machine: a fresh sandbox, so the trial starts with all its days and cleans.
 [ "$cmd" = test ] && rm -rf "$sandbox/test" && sandbox=$sandbox/test
-mkdir -p "$sandbox"/{home,ProgramData,registry,AppData/Roaming,AppData/Local,Windows/Temp,Temp,UrlCache,Credentials,PStore,Outlook,updates,bin}
+mkdir -p "$sandbox"/{home,ProgramData,registry,AppData/Roaming,AppData/Local,Windows/Temp,Temp,UrlCache,Credentials,PStore,Outlook,OpenWindows,updates,bin}
 sandbox=$(cd "$sandbox" && pwd)
 # Windows' regedit, which /FA and /-FA run to import their .reg file: the stand-in stubs/regedit.
 printf '#!/bin/sh\nexec mono "%s/regedit.exe" "$@"\n' "$bin" >"$sandbox/bin/regedit" && chmod +x "$sandbox/bin/regedit"
@@ -28,7 +28,7 @@ export APPDATA=$sandbox/AppData/Roaming LOCALAPPDATA=$sandbox/AppData/Local WIND
 export AppData=$APPDATA LocalAppData=$LOCALAPPDATA WinDir=$WINDIR
 export PROGRAMDATA=$sandbox/ProgramData ProgramData=$sandbox/ProgramData
 export ICP_URLCACHE=$sandbox/UrlCache ICP_CREDENTIALS=$sandbox/Credentials ICP_PSTORE=$sandbox/PStore
-export ICP_OUTLOOK_STORES=$sandbox/Outlook ICP_SHUTDOWN_LOG=$sandbox/shutdown.log
+export ICP_OUTLOOK_STORES=$sandbox/Outlook ICP_SHUTDOWN_LOG=$sandbox/shutdown.log ICP_WINDOWS=$sandbox/OpenWindows
 export ICP_UPDATE_PORT=${ICP_UPDATE_PORT:-8731}
 export http_proxy=http://127.0.0.1:$ICP_UPDATE_PORT
 

@@ -4,11 +4,21 @@
  * InstantCleanerPro.exe.config. Strings arrive as UTF-8 (Mono's CharSet.Auto on Linux), but for
  * SHFileOperation.
  *
- * Window-manager calls return neutral values. The rest does the real work on this machine:
+ * Window-manager calls return neutral values, but for these:
+ * - SendMessage and SendNotifyMessage to HWND_ALL (0xFFFF) deliver the message to this process's
+ *   own top-level windows (System.Windows.Forms' Application.OpenForms, through XplatUI.SendMessage:
+ *   at once on the window's own thread, queued on another); other processes' windows are out of reach.
+ * - FindWindow: the other programs' top-level windows are the files directly in the folder named
+ *   by ICP_WINDOWS, each named by its window class and holding its title (first line). A window
+ *   matches when its class and its title equal the given ones (case aside); a NULL one matches any.
+ *   The handle is the file's inode.
+ * The rest does the real work on this machine:
  * - CreateFile opens the file with Mono's own System.IO.FileStream (embedding API), so that
  *   `New FileStream(handle, ...)` accepts the handle; CloseHandle closes it through MonoIO.
- * - CreateFileMapping/MapViewOfFile: POSIX shared memory "/<name>"; a mapping no process holds
- *   (flock) starts empty again, as a Windows mapping does once its last handle is closed.
+ * - CreateFileMapping/MapViewOfFile: memory of this process (memfd_create), shared by the handles
+ *   of the same name, freed when the last handle and view are closed. Windows' named mappings are
+ *   machine-wide, but Mono's named mutex that tells a second copy of the program is process-local,
+ *   so each start keeps its own mapping.
  * - GetDiskFreeSpace(Ex): statvfs. GetDriveType: statfs.
  * - Recycle bin: the XDG home trash, $XDG_DATA_HOME/Trash (default ~/.local/share/Trash), with
  *   files/ and info/. It is the bin of the root "/" (and of NULL or "" = all bins); other roots
@@ -34,7 +44,6 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
-#include <sys/file.h>
 #include <sys/mman.h>
 #include <sys/stat.h>
 #include <sys/statfs.h>
@@ -46,6 +55,7 @@ typedef void MonoObject;
 void *mono_domain_get(void);
 void *mono_get_corlib(void);
 void *mono_class_from_name(void *image, const char *name_space, const char *name);
+void *mono_image_loaded(const char *name);
 void *mono_class_get_method_from_name(void *klass, const char *name, int param_count);
 void *mono_method_desc_new(const char *name, int include_namespace);
 void *mono_method_desc_search_in_class(void *desc, void *klass);
@@ -59,13 +69,77 @@ typedef int BOOL;
 
 /* ---- user32, gdi32, dwmapi: no window manager of Windows here ---- */
 
-int SendMessage(void *hwnd, int msg, int wparam, int lparam) { return 0; }
-BOOL SendNotifyMessage(void *hwnd, int msg, int wparam, int lparam) { return 1; }
+#define HWND_ALL ((void *)(intptr_t)0xFFFF)
+
+/* Sends the message to each of this process's open forms. */
+static void send_to_own_windows(int msg, int wparam, int lparam)
+{
+	static void *get_open_forms, *get_count, *get_item, *get_handle, *send;
+	void *forms_image = mono_image_loaded("System.Windows.Forms");
+	MonoObject *exc = NULL;
+	if (forms_image == NULL) return;  /* no window in this process */
+	if (send == NULL) {
+		get_open_forms = mono_class_get_method_from_name(mono_class_from_name(forms_image, "System.Windows.Forms", "Application"), "get_OpenForms", 0);
+		get_count = mono_class_get_method_from_name(mono_class_from_name(mono_get_corlib(), "System.Collections", "ReadOnlyCollectionBase"), "get_Count", 0);
+		get_item = mono_method_desc_search_in_class(mono_method_desc_new(":get_Item(int)", 0), mono_class_from_name(forms_image, "System.Windows.Forms", "FormCollection"));
+		get_handle = mono_class_get_method_from_name(mono_class_from_name(forms_image, "System.Windows.Forms", "Control"), "get_Handle", 0);
+		send = mono_class_get_method_from_name(mono_class_from_name(forms_image, "System.Windows.Forms", "XplatUI"), "SendMessage", 4);
+	}
+	MonoObject *forms = mono_runtime_invoke(get_open_forms, NULL, NULL, &exc);
+	int count = *(int *)mono_object_unbox(mono_runtime_invoke(get_count, forms, NULL, &exc));
+	/* The handles first: a window's answer may open or close forms. */
+	intptr_t handles[count > 0 ? count : 1], w = wparam, l = lparam;
+	for (int i = 0; i < count; i++) {
+		void *args[] = { &i };
+		handles[i] = *(intptr_t *)mono_object_unbox(mono_runtime_invoke(get_handle, mono_runtime_invoke(get_item, forms, args, &exc), NULL, &exc));
+	}
+	for (int i = 0; i < count; i++) {
+		void *args[] = { &handles[i], &msg, &w, &l };
+		mono_runtime_invoke(send, NULL, args, &exc);
+	}
+}
+
+int SendMessage(void *hwnd, int msg, int wparam, int lparam)
+{
+	if (hwnd == HWND_ALL) send_to_own_windows(msg, wparam, lparam);
+	return 0;
+}
+
+BOOL SendNotifyMessage(void *hwnd, int msg, int wparam, int lparam)
+{
+	if (hwnd == HWND_ALL) send_to_own_windows(msg, wparam, lparam);
+	return 1;
+}
+
 BOOL RegisterHotKey(void *hwnd, int id, int modifiers, int vk) { return 1; }
 BOOL UnregisterHotKey(void *hwnd, int id) { return 1; }
 BOOL SetForegroundWindow(void *hwnd) { return 1; }
 void *GetForegroundWindow(void) { return NULL; }
-void *FindWindow(const char *class_name, const char *window_name) { return NULL; }
+void *FindWindow(const char *class_name, const char *window_name)
+{
+	const char *folder = getenv("ICP_WINDOWS");
+	char path[4096], *title = NULL;
+	size_t capacity = 0;
+	void *found = NULL;
+	DIR *d;
+	struct dirent *e;
+	if (folder == NULL || *folder == 0 || (d = opendir(folder)) == NULL) return NULL;
+	while (found == NULL && (e = readdir(d)) != NULL) {
+		struct stat st;
+		snprintf(path, sizeof path, "%s/%s", folder, e->d_name);
+		FILE *f = stat(path, &st) == 0 && S_ISREG(st.st_mode) ? fopen(path, "r") : NULL;
+		if (f == NULL) continue;
+		ssize_t n = getline(&title, &capacity, f);
+		fclose(f);
+		if (n > 0 && title[n - 1] == '\n') title[--n] = 0;
+		if ((class_name == NULL || strcasecmp(e->d_name, class_name) == 0) &&
+		    (window_name == NULL || strcasecmp(n >= 0 ? title : "", window_name) == 0))
+			found = (void *)(intptr_t)st.st_ino;
+	}
+	closedir(d);
+	free(title);
+	return found;
+}
 BOOL UpdateLayeredWindow(void *hwnd, void *hdc_dst, void *pt_dst, void *size, void *hdc_src,
                          void *pt_src, int key, void *blend, int flags) { return 1; }
 void *GetDC(void *hwnd) { return NULL; }
@@ -79,7 +153,7 @@ int DwmExtendFrameIntoClientArea(void *hwnd, void *margins) { return 0; }
 
 /* ---- handles of this library: file mappings, their views, the process token ---- */
 
-struct object { struct object *next; int fd; void *view; size_t size; };
+struct object { struct object *next; int fd; void *view; size_t size; char *name; };
 static struct object *objects;
 
 static struct object *new_object(int fd, void *view, size_t size)
@@ -103,18 +177,19 @@ static struct object *take_object(void *h, int by_view)
 
 void *CreateFileMapping(void *file, void *attributes, int protect, int size_high, int size_low, const char *name)
 {
-	char shm_name[256];
 	off_t size = ((off_t)(unsigned)size_high << 32) | (unsigned)size_low;
 	struct stat st;
+	int fd = -1;
 	if (file != INVALID_HANDLE_VALUE || name == NULL) return NULL;
-	snprintf(shm_name, sizeof shm_name, "/%s", name);
-	int fd = shm_open(shm_name, O_RDWR | O_CREAT, 0600);
+	/* A handle of the same name still open: the same memory. */
+	for (struct object *o = objects; o && fd < 0; o = o->next)
+		if (o->name && strcmp(o->name, name) == 0) fd = dup(o->fd);
+	if (fd < 0) fd = memfd_create(name, 0);
 	if (fd < 0) return NULL;
-	/* No other process holds it: it is a new mapping. */
-	if (flock(fd, LOCK_EX | LOCK_NB) == 0) ftruncate(fd, 0);
 	if (fstat(fd, &st) == 0 && st.st_size < size) ftruncate(fd, size);
-	flock(fd, LOCK_SH);
-	return new_object(fd, NULL, size);
+	struct object *mapping = new_object(fd, NULL, size);
+	mapping->name = strdup(name);
+	return mapping;
 }
 
 void *MapViewOfFile(void *mapping, int access, int offset_high, int offset_low, int bytes)
@@ -179,6 +254,7 @@ BOOL CloseHandle(void *handle)
 	struct object *o = take_object(handle, 0);
 	if (o) {
 		if (o->fd >= 0) close(o->fd);
+		free(o->name);
 		free(o);
 		return 1;
 	}
