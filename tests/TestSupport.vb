@@ -24,10 +24,15 @@ Friend Module TestSupport
       Application.DoEvents()
    End Sub
 
+   ''' <summary>Starts the built program with the arguments as a process of its own.</summary>
+   Public Function StartProgram(ByVal args As String) As Process
+      Dim exe As String = Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe")
+      Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False})
+   End Function
+
    ''' <summary>Starts the built program with the arguments and ends it once done holds.</summary>
    Public Sub StartProgramUntil(ByVal args As String, ByVal done As Func(Of Boolean))
-      Dim exe As String = Path.Combine(Settings.ApplicationDirectory, "InstantCleanerPro.exe")
-      Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False})
+      Using program As Process = StartProgram(args)
          Try
             Assert.True(WaitFor(done), args)
          Finally
@@ -44,6 +49,19 @@ Friend Module TestSupport
       Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")
          Return key IsNot Nothing AndAlso key.GetValue("ScanPrefsData") IsNot Nothing
       End Using
+   End Function
+
+   ''' <summary>
+   ''' frmMain shown as the splash's StartICPThread shows it. The tests dispose the window: its own
+   ''' close ends the thread's message loop (Application.ExitThread), which later tests on this thread
+   ''' still need.
+   ''' </summary>
+   Public Function StartMain() As frmMain
+      ExtensionSupport.Initialize()
+      Dim f As New frmMain
+      f.ShowDialogEx(False, False)
+      Assert.True(WaitFor(Function() f.wizard.Page IsNot Nothing))
+      Return f
    End Function
 
    ''' <summary>The tests begin behind the trial, which the program's first start records.</summary>

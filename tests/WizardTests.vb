@@ -157,18 +157,6 @@ Public Class WizardTests
       Assert.Null(Registry.ClassesRoot.OpenSubKey("Folder\shell\shred"))
    End Sub
 
-   ''' <summary>
-   ''' The tests dispose the window: its own close ends the thread's message loop
-   ''' (Application.ExitThread), which later tests on this thread still need.
-   ''' </summary>
-   Private Shared Function StartMain() As frmMain
-      ExtensionSupport.Initialize()
-      Dim f As New frmMain
-      f.ShowDialogEx(False, False)
-      Assert.True(WaitFor(Function() f.wizard.Page IsNot Nothing))
-      Return f
-   End Function
-
    Private Shared Function HotkeyBox(ByVal page As AeroWizardOptionsPage) As Rectangle
       Return page.RectangleToClient(page.tbGlobalKey.RectangleToScreen(page.tbGlobalKey.ClientRectangle))
    End Function
