@@ -135,16 +135,22 @@ Public Class ExtensionTests
          Dim lv As ListView = CType(main.wizard.Page, AeroWizardOptionsPage).pnlExt.lvExtensions
          Assert.Equal(7, lv.Items.Count)
          For Each lvi As ListViewItem In lv.Items
-            Dim info As ExtensionInfo = CType(lvi.Tag, IExtension).Info
-            If info.AssemblyPath.EndsWith("ToolbarsPluginYahoo.DLL") Then lvi.Checked = False
-            lvi.Selected = info.AssemblyPath = copy
+            lvi.Selected = CType(lvi.Tag, IExtension).Info.AssemblyPath = copy
          Next
          CType(main.wizard.Page, AeroWizardOptionsPage).pnlExt.btnUninstall.PerformClick()
          main.wizard.GoForward()
 
-         ' Saved: Yahoo's category is gone at once, so the scan page Options came from is not shown
-         ' again and the next Scan Now does not offer it; the marked DLL is not loaded and goes at
-         ' the next start.
+         ' The marked DLL is no longer loaded, so Options again does not offer it to be kept.
+         Click(main.btnOptions)
+         lv = CType(main.wizard.Page, AeroWizardOptionsPage).pnlExt.lvExtensions
+         Assert.Equal(6, lv.Items.Count)
+         For Each lvi As ListViewItem In lv.Items
+            If CType(lvi.Tag, IExtension).Info.AssemblyPath.EndsWith("ToolbarsPluginYahoo.DLL") Then lvi.Checked = False
+         Next
+         main.wizard.GoForward()
+
+         ' Saved: Yahoo's category is gone at once, so the page Options came from is not shown again
+         ' and the next Scan Now does not offer it; the marked DLL goes at the next start.
          Click(DirectCast(main.wizard.Page, AeroWizardTaskPage).btnScan)
          Assert.DoesNotContain(DirectCast(main.wizard.Page, AeroWizardScanPage).pnlSections.Controls.OfType(Of CheckBox), Function(c) c.Text = "&Yahoo Toolbar")
          Assert.Null(Category("&Yahoo Toolbar"))

@@ -76,9 +76,9 @@ Public Class ScanTests
    End Sub
 
 
-   ''' <summary>Scan Now with only the named category boxes checked, then Next; waits for the results.</summary>
+   ''' <summary>Scan Now (unless the scan page shows) with only the named category boxes checked, then Next; waits for the results.</summary>
    Private Function Scan(ByVal ParamArray names As String()) As AeroWizardScanResultsPage
-      Click(m_main.btnCleanNow)
+      If Not TypeOf m_main.wizard.Page Is AeroWizardScanPage Then Click(m_main.btnCleanNow)
       Dim page As AeroWizardScanPage = DirectCast(m_main.wizard.Page, AeroWizardScanPage)
       For Each cb As CheckBox In page.pnlSections.Controls.OfType(Of CheckBox)()
          If TypeOf cb.Tag Is ItemCategory Then cb.Checked = names.Contains(cb.Name)
@@ -191,6 +191,34 @@ Public Class ScanTests
       Assert.Equal(New String() {"# Netscape HTTP Cookie File", ".keep.example"}, File.ReadAllLines(Path.Combine(m_profile, "cookies.txt")).Select(Function(l) l.Split(ControlChars.Tab)(0)).ToArray())
       Assert.Equal(0, SQLiteHelper.Select(Path.Combine(m_profile, "places.sqlite"), "moz_places", "id").Rows.Count)
       Assert.DoesNotContain("setup.exe", File.ReadAllText(Path.Combine(m_profile, "downloads.rdf")))
+   End Sub
+
+   <Fact>
+   Public Sub ThePagesThatOptionsGoesBackToScanAndEraseThroughTheReloadedPlugins()
+      Dim google As String = Path.Combine(Environment.GetEnvironmentVariable("AppData"), "Google", "Local Search History", "google%2Eweb.w")
+      Directory.CreateDirectory(Path.GetDirectoryName(google))
+      File.WriteAllBytes(google, Text.Encoding.Unicode.GetBytes("one" & vbLf & "two"))
+      Dim confirmation As Integer = Settings.ReadInteger(Settings.ShowConfirmationDialog)
+      Settings.WriteInteger(Settings.ShowConfirmationDialog, 2)
+      Try
+         ' Options > Next reloads the plug-ins, then goes back to the page Options was opened from.
+         Click(m_main.btnCleanNow)
+         Click(m_main.btnOptions)
+         Click(m_main.btnNext)
+         Assert.IsType(Of AeroWizardScanPage)(m_main.wizard.Page)
+         Dim page As AeroWizardScanResultsPage = Scan("cbToolbarGoogle")
+         Assert.StartsWith("2 items", Row(page, "cbToolbarGoogle"))
+
+         Click(m_main.btnOptions)
+         Click(m_main.btnNext)
+         Assert.Same(page, m_main.wizard.Page)
+         Click(m_main.btnNext)
+         Assert.True(WaitFor(Function() TypeOf m_main.wizard.Page Is AeroWizardFinishPage))
+         Assert.Equal(0, New FileInfo(google).Length)
+      Finally
+         Settings.WriteInteger(Settings.ShowConfirmationDialog, confirmation)
+         Directory.Delete(Path.Combine(Environment.GetEnvironmentVariable("AppData"), "Google"), True)
+      End Try
    End Sub
 
    <Fact>

@@ -60,6 +60,16 @@ Public Class ShredTests
          Assert.Equal("The task has been completed", frm.wizard.Page.Title)
          Assert.False(File.Exists(a) OrElse File.Exists(b) OrElse Directory.Exists(folder))
          Assert.Empty(Directory.GetFileSystemEntries(m_folder))
+
+         ' Back lists the shredded paths again; with none of them left, Next stays and takes no clean.
+         Dim cleans As Integer = Settings.CleansRemaining
+         Click(frm.btnBack)
+         Dim details As AeroWizardShredDetailsPage = Assert.IsType(Of AeroWizardShredDetailsPage)(frm.wizard.Page)
+         Click(frm.btnNext)
+         Assert.Same(details, frm.wizard.Page)
+         Assert.Empty(details.lvItems.Items)
+         Assert.False(frm.btnNext.Visible AndAlso frm.btnNext.Enabled)
+         Assert.Equal(cleans, Settings.CleansRemaining)
       Finally
          frm.Dispose()
          Settings.ShredderMethod = oldMethod

@@ -27,17 +27,16 @@ Friend Class AeroWizardExtensionsControl
         Dim changed As Boolean = False
         For Each lvi As ListViewItem In lvExtensions.Items
             Dim info As ExtensionInfo = CType(lvi.Tag, IExtension).Info
-            changed = changed OrElse info.Enabled <> lvi.Checked
+            Dim uninstalling As Boolean = lvi.SubItems(2).Text.Length > 0
+            changed = changed OrElse info.Enabled <> lvi.Checked OrElse info.Uninstalling <> uninstalling
             info.Enabled = lvi.Checked
-            info.Uninstalling = lvi.SubItems(2).Text.Length > 0
+            info.Uninstalling = uninstalling
             Settings.WriteExtensionInfo(info)
         Next
-        ' A plug-in switched on or off brings or takes away its categories at once. The pages kept
-        ' for Back show the old ones, so Options goes on to the task page instead.
-        If changed Then
-            ExtensionSupport.LoadExtensions()
-            AeroWizardContainer.GlobalInstance.ClearHistory()
-        End If
+        ' The main form reloads the plug-ins next: one switched on or off brings or takes away its
+        ' categories at once, and a marked one is no longer loaded. The pages kept for Back show
+        ' the old ones, so Options goes on to the task page instead.
+        If changed Then AeroWizardContainer.GlobalInstance.ClearHistory()
     End Sub
 
     Private Sub OnUninstallClicked(ByVal sender As Object, ByVal e As EventArgs) Handles btnUninstall.Click

@@ -163,6 +163,9 @@ Class AeroWizardOptionsPage
             End If
         End If
 
+        ' The main form's reload of the plug-ins reads their settings, so those are written first.
+        pnlExt.SaveSettings()
+
         ' The main form is told only after every setting has been confirmed.
         frmMain.s_frmInstance.SettingsUpdated()
 
@@ -174,7 +177,6 @@ Class AeroWizardOptionsPage
         Settings.WritePreference3(awspExt.Name, awspExt.ContentVisible)
 
         pnlExclusions.SaveExclusions()
-        pnlExt.SaveSettings()
 
         ' When this page was opened from another step, go back to it instead of moving on.
         If Wizard.CanGoBack Then

@@ -208,6 +208,7 @@ Partial Friend Class AeroWizardScanPage
         Dim names(alChecked.Count - 1) As String
         For i As Integer = 0 To alChecked.Count - 1
             Dim child As CheckBox = CType(alChecked(i), CheckBox)
+            child.Tag = CurrentCategory(CType(child.Tag, ItemCategory))
             Dim cb As CheckBox = CType(m_dictControls(child), CheckBox)
             If Not dict.Contains(cb) Then dict(cb) = New ArrayList
             CType(dict(cb), ArrayList).Add(child)
@@ -217,6 +218,21 @@ Partial Friend Class AeroWizardScanPage
         Settings.WriteString(Settings.RememberScanPrefs, String.Join(";", names))
 
         Return New AeroWizardScanProgressPage(alChecked, dict, dictControls)
+    End Function
+
+    ''' <summary>
+    ''' Options > Next reloads the plug-ins, whose scanners know only their new categories, so a
+    ''' plug-in category of this page is scanned as the loaded one of its Name.
+    ''' </summary>
+    Private Shared Function CurrentCategory(ByVal category As ItemCategory) As ItemCategory
+        If category.Scanner IsNot Nothing AndAlso ExtensionSupport.ScanSections IsNot Nothing Then
+            For Each section As ScanSection In ExtensionSupport.ScanSections
+                For Each loaded As ItemCategory In section.Categories
+                    If loaded.Name = category.Name Then Return loaded
+                Next
+            Next
+        End If
+        Return category
     End Function
 
     Public Overrides ReadOnly Property ForwardButtonNecessary() As Boolean

@@ -75,11 +75,15 @@ Friend Class AeroWizardShredDetailsPage
     Public Overrides Function GetNextPage() As AeroWizardPage
         If Settings.IsRegistered OrElse Settings.CanTry Then
             Dim list As New BasicItemList
-            For Each lvi As ListViewItem In lvItems.Items
-                ' A path shredded already (Back after a shred) or deleted since is left out, as
+            For i As Integer = lvItems.Items.Count - 1 To 0 Step -1
+                ' A path shredded already (Back after a shred) or deleted since leaves the list, as
                 ' AddPaths leaves it out.
-                If File.Exists(lvi.Text) OrElse Directory.Exists(lvi.Text) Then list.Add(New FileItem(lvi.Text, ItemCategories.ShreddedFiles))
+                Dim p As String = lvItems.Items(i).Text
+                If File.Exists(p) OrElse Directory.Exists(p) Then list.Insert(0, New FileItem(p, ItemCategories.ShreddedFiles)) Else lvItems.Items.RemoveAt(i)
             Next
+            ' With nothing left the page stays, as with an empty list.
+            UpdateNext()
+            If list.Count = 0 Then Return Nothing
             Return New AeroWizardDeletionProgressPage(list, True)
         End If
 
