@@ -42,13 +42,12 @@ Friend Module TestSupport
    End Sub
 
    ''' <summary>
-   ''' Whether a first start recorded the trial. The key is closed each time: Mono keeps the values
-   ''' of a key that stays open, and would not see the program's writes.
+   ''' Whether a first start recorded the trial: HasInstalledBefore, which it sets after the trial's
+   ''' dates and cleans. It closes its key each time: Mono keeps the values of a key that stays open,
+   ''' and would not see the program's writes.
    ''' </summary>
    Public Function TrialRecorded() As Boolean
-      Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro")
-         Return key IsNot Nothing AndAlso key.GetValue("ScanPrefsData") IsNot Nothing
-      End Using
+      Return Program.HasInstalledBefore
    End Function
 
    ''' <summary>
