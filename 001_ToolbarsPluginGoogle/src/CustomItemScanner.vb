@@ -41,6 +41,7 @@ Friend Class CustomItemScanner
                     If ch = vbLf Then
                         If strTMP.Length > 0 Then
                             list.Add(New GoogleItem(strTMP, gtbHistory, ScannerShared.GoogleItemCategory))
+                            If countDetected Then Statistics.FilesDetected += 1L
                             strTMP = ""
                         End If
                     Else

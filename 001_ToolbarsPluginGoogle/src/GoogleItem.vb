@@ -67,6 +67,7 @@ Friend Class GoogleItem
 
             'Increase statistics counter
             Statistics.FilesRemoved += 1
+            Return True
         Catch
         End Try
     End Function

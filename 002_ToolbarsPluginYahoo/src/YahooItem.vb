@@ -57,12 +57,14 @@ Friend Class YahooItem
         Try
             ' This path must match ScannerShared.YahooKey, or deletes target a different key from
             ' the one scanned.
-            Dim regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Yahoo\Companion\SearchHistory", True)
-            ' If the value is missing this throws and is swallowed, so the removed count rises
-            ' only after a real delete.
-            regkey.DeleteValue(m_strEntry, True)
-            regkey.Close()
+            Using regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Yahoo\Companion\SearchHistory", True)
+                ' If the value is missing this throws and is swallowed, so the removed count rises
+                ' only after a real delete.
+                regkey.DeleteValue(m_strEntry, True)
+                regkey.Close()
+            End Using
             InstantCleanerPro.Statistics.RegistryEntriesRemoved += 1
+            Return True
         Catch
         End Try
     End Function

@@ -32,11 +32,11 @@ Friend Class CustomItemScanner
     ''' </summary>
     Private Function GetOfficeVersions() As String()
         Try
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(ScannerShared.OfficeVersionsKey)
-
-            If key IsNot Nothing Then
-                Return key.GetSubKeyNames()
-            End If
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(ScannerShared.OfficeVersionsKey)
+                If key IsNot Nothing Then
+                    Return key.GetSubKeyNames()
+                End If
+            End Using
         Catch
         End Try
 
@@ -60,34 +60,34 @@ Friend Class CustomItemScanner
         Try
             ' Any exception, such as a value that isn't a string, ends the scan of this key; items
             ' added before it stay in the list.
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
+                If key IsNot Nothing Then
+                    Dim names As String() = key.GetValueNames()
+                    Dim s As String
+                    Dim i As Integer
 
-            If key IsNot Nothing Then
-                Dim names As String() = key.GetValueNames()
-                Dim s As String
-                Dim i As Integer
+                    For Each subkeyName As String In names
+                        ' A missing value reads as "", so an empty or blank entry is skipped and not
+                        ' counted.
+                        s = CType(key.GetValue(subkeyName, ""), String).Trim()
 
-                For Each subkeyName As String In names
-                    ' A missing value reads as "", so an empty or blank entry is skipped and not
-                    ' counted.
-                    s = CType(key.GetValue(subkeyName, ""), String).Trim()
+                        If s.Length > 0 Then
+                            ' Only the text after the first '*' is kept, e.g. "x*C:\a.pptx" becomes
+                            ' "C:\a.pptx". An entry without '*' is kept whole.
+                            i = s.IndexOf("*"c)
 
-                    If s.Length > 0 Then
-                        ' Only the text after the first '*' is kept, e.g. "x*C:\a.pptx" becomes
-                        ' "C:\a.pptx". An entry without '*' is kept whole.
-                        i = s.IndexOf("*"c)
+                            If i >= 0 Then
+                                s = s.Substring(i + 1)
+                            End If
 
-                        If i >= 0 Then
-                            s = s.Substring(i + 1)
+                            ' Takes the shown text, the full key path and the value name, so each item
+                            ' points at one value.
+                            list.Add(New RegistryItem(s, key.Name, subkeyName, category))
+                            Statistics.RegistryEntriesDetected += 1
                         End If
-
-                        ' Takes the shown text, the full key path and the value name, so each item
-                        ' points at one value.
-                        list.Add(New RegistryItem(s, key.Name, subkeyName, category))
-                        Statistics.RegistryEntriesDetected += 1
-                    End If
-                Next
-            End If
+                    Next
+                End If
+            End Using
         Catch
         End Try
     End Sub
@@ -101,17 +101,18 @@ Friend Class CustomItemScanner
         Dim strRegKey As String = String.Format(keyName, strVersion, productName)
 
         Try
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
-            ' In this layout one item stands for the whole "Settings" value. It is added only when
-            ' that value exists.
-            Dim subkeyName As String = "Settings"
-            ' For example, "PowerPoint" gives the text "PowerPoint" File History with the quotes.
-            Dim s As String = String.Format("""{0}"" File History", productName)
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
+                ' In this layout one item stands for the whole "Settings" value. It is added only when
+                ' that value exists.
+                Dim subkeyName As String = "Settings"
+                ' For example, "PowerPoint" gives the text "PowerPoint" File History with the quotes.
+                Dim s As String = String.Format("""{0}"" File History", productName)
 
-            If key IsNot Nothing AndAlso key.GetValue(subkeyName, Nothing) IsNot Nothing Then
-                list.Add(New RegistryItem(s, key.Name, subkeyName, category))
-                Statistics.RegistryEntriesDetected += 1
-            End If
+                If key IsNot Nothing AndAlso key.GetValue(subkeyName, Nothing) IsNot Nothing Then
+                    list.Add(New RegistryItem(s, key.Name, subkeyName, category))
+                    Statistics.RegistryEntriesDetected += 1
+                End If
+            End Using
         Catch
         End Try
     End Sub

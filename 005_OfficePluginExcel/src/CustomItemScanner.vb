@@ -26,14 +26,12 @@ Friend Class CustomItemScanner : Inherits ItemScanner
     ''' paths that do not exist, and those are skipped.
     ''' </summary>
     Private Function GetOfficeVersions() As String()
-        Dim officeKey As RegistryKey
-
         Try
-            officeKey = Registry.CurrentUser.OpenSubKey(ScannerShared.OfficeVersionsKey)
-
-            If Not officeKey Is Nothing Then
-                Return officeKey.GetSubKeyNames()
-            End If
+            Using officeKey As RegistryKey = Registry.CurrentUser.OpenSubKey(ScannerShared.OfficeVersionsKey)
+                If Not officeKey Is Nothing Then
+                    Return officeKey.GetSubKeyNames()
+                End If
+            End Using
         Catch
         End Try
 
@@ -57,38 +55,36 @@ Friend Class CustomItemScanner : Inherits ItemScanner
 
     Private Sub ScanOfficeMRUHelper(ByVal list As BasicItemList, ByVal category As ItemCategory, ByVal strRegKey As String)
         Try
-            Dim regMRU As RegistryKey
+            Using regMRU As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
+                If Not regMRU Is Nothing Then
+                    Dim valueNames() As String = regMRU.GetValueNames()
+                    Dim value As String
+                    Dim index As Integer
+                    Dim valueName As String
 
-            regMRU = Registry.CurrentUser.OpenSubKey(strRegKey)
+                    For Each valueName In valueNames
+                        ' A value that cannot become a String throws. The Catch then ends the
+                        ' whole key, though items already added are kept.
+                        value = CType(regMRU.GetValue(valueName, ""), String).Trim
 
-            If Not regMRU Is Nothing Then
-                Dim valueNames() As String = regMRU.GetValueNames()
-                Dim value As String
-                Dim index As Integer
-                Dim valueName As String
+                        If value.Length > 0 Then
+                            ' Only the text after the first asterisk is kept as the display name,
+                            ' so "ab*C:\x.xls" becomes "C:\x.xls".
+                            index = value.IndexOf("*"c)
 
-                For Each valueName In valueNames
-                    ' A value that cannot become a String throws. The Catch then ends the
-                    ' whole key, though items already added are kept.
-                    value = CType(regMRU.GetValue(valueName, ""), String).Trim
+                            If index >= 0 Then
+                                value = value.Substring(index + 1)
+                            End If
 
-                    If value.Length > 0 Then
-                        ' Only the text after the first asterisk is kept as the display name,
-                        ' so "ab*C:\x.xls" becomes "C:\x.xls".
-                        index = value.IndexOf("*"c)
+                            ' The key path and value name, not the trimmed text, identify what
+                            ' gets cleaned.
+                            list.Add(New RegistryItem(value, regMRU.Name, valueName, category))
 
-                        If index >= 0 Then
-                            value = value.Substring(index + 1)
+                            Statistics.RegistryEntriesDetected += 1
                         End If
-
-                        ' The key path and value name, not the trimmed text, identify what
-                        ' gets cleaned.
-                        list.Add(New RegistryItem(value, regMRU.Name, valueName, category))
-
-                        Statistics.RegistryEntriesDetected += 1
-                    End If
-                Next
-            End If
+                    Next
+                End If
+            End Using
         Catch
         End Try
     End Sub
@@ -114,20 +110,20 @@ Friend Class CustomItemScanner : Inherits ItemScanner
         strRegKey = String.Format(keyName, strVersion, productName)
 
         Try
-            Dim regKey As RegistryKey
             ' Only whether Settings exists is checked. Its content is never read.
             Dim valueName As String = "Settings"
             Dim itemName As String
 
-            regKey = Registry.CurrentUser.OpenSubKey(strRegKey)
-            ' For example, "Excel" gives "Excel" File History, with the quotes included.
-            itemName = String.Format("""{0}"" File History", productName)
+            Using regKey As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
+                ' For example, "Excel" gives "Excel" File History, with the quotes included.
+                itemName = String.Format("""{0}"" File History", productName)
 
-            If Not regKey Is Nothing AndAlso regKey.GetValue(valueName, Nothing) IsNot Nothing Then
-                list.Add(New RegistryItem(itemName, regKey.Name, valueName, category))
+                If Not regKey Is Nothing AndAlso regKey.GetValue(valueName, Nothing) IsNot Nothing Then
+                    list.Add(New RegistryItem(itemName, regKey.Name, valueName, category))
 
-                Statistics.RegistryEntriesDetected += 1
-            End If
+                    Statistics.RegistryEntriesDetected += 1
+                End If
+            End Using
         Catch
         End Try
     End Sub

@@ -19,22 +19,23 @@ Class CustomItemScanner
         Try
 
             ' Opened read-only; a missing key lists nothing.
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(ScannerShared.MsnSearchBoxKey)
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(ScannerShared.MsnSearchBoxKey)
 
-            If Not key Is Nothing Then
-                Dim entries() As String = New String() {}
-                ' A History value of another type fails the cast and ends the scan silently.
-                entries = CType(key.GetValue(ScannerShared.MsnSearchBoxEntry, entries), String())
+                If Not key Is Nothing Then
+                    Dim entries() As String = New String() {}
+                    ' A History value of another type fails the cast and ends the scan silently.
+                    entries = CType(key.GetValue(ScannerShared.MsnSearchBoxEntry, entries), String())
 
-                Dim value As String
-                For Each value In entries
-                    ' One item per entry, so duplicate strings give separate items.
-                    list.Add(New WindowsLiveItem(value, key.Name, ScannerShared.MsnSearchBoxEntry, ScannerShared.WindowsLiveItemCategory))
-                    Statistics.RegistryEntriesDetected = Statistics.RegistryEntriesDetected + 1
-                Next
+                    Dim value As String
+                    For Each value In entries
+                        ' One item per entry, so duplicate strings give separate items.
+                        list.Add(New WindowsLiveItem(value, key.Name, ScannerShared.MsnSearchBoxEntry, ScannerShared.WindowsLiveItemCategory))
+                        Statistics.RegistryEntriesDetected = Statistics.RegistryEntriesDetected + 1
+                    Next
 
-                key.Close()
-            End If
+                    key.Close()
+                End If
+            End Using
 
         Catch
         End Try

@@ -65,6 +65,7 @@ Class WindowsLiveItem
 
             ' Counted once per item, however many matching entries were removed.
             Statistics.RegistryEntriesRemoved = Statistics.RegistryEntriesRemoved + 1
+            Return True
         Catch
         End Try
     End Function
