@@ -48,6 +48,8 @@ Public Class ScanTests
          "  <RDF:Seq RDF:about=""NC:DownloadsRoot""><RDF:li RDF:resource=""/home/u/setup.exe""/></RDF:Seq>" & vbLf &
          "  <RDF:Description RDF:about=""/home/u/setup.exe"" NC:Name=""setup.exe""/>" & vbLf &
          "</RDF:RDF>")
+      ' A saved password whose record, the last, ends the file without a closing "." line.
+      File.WriteAllLines(Path.Combine(m_profile, "signons.txt"), New String() {"#2c", ".", "https://gone.example:443", "user", "~u"})
       Dim conn As New Finisar.SQLite.SQLiteConnection("Data Source=" & Path.Combine(m_profile, "places.sqlite") & ";New=True;Version=3")
       conn.Open()
       For Each sql As String In New String() {"CREATE TABLE moz_places (id INTEGER PRIMARY KEY, url TEXT)",
@@ -158,7 +160,7 @@ Public Class ScanTests
       ExclusionInfo.SetExclusionInformation(New ExclusionInfo() {
          New ExclusionInfo With {.Category = ExclusionType.File, .Condition = 1, .ConditionValue = "keep"},
          New ExclusionInfo With {.Category = ExclusionType.Cookie, .Condition = 1, .ConditionValue = "keep.example"}})
-      Dim page As AeroWizardScanResultsPage = Scan("cbTemp", "cbWindowsTemp", "cbRun", "cbIEAddressBar", "cbIEVisited", "cbFFCookies", "cbFFHistory", "cbFFDownloads")
+      Dim page As AeroWizardScanResultsPage = Scan("cbTemp", "cbWindowsTemp", "cbRun", "cbIEAddressBar", "cbIEVisited", "cbFFCookies", "cbFFHistory", "cbFFDownloads", "cbFFPasswords")
       ' The address bar history is left out on the results page.
       page.pnlItems.Controls.OfType(Of CheckBox)().Single(Function(c) c.Name = "cbIEAddressBar").Checked = False
       Dim cleans As Integer = Settings.CleansRemaining
@@ -191,6 +193,7 @@ Public Class ScanTests
       Assert.Equal(New String() {"# Netscape HTTP Cookie File", ".keep.example"}, File.ReadAllLines(Path.Combine(m_profile, "cookies.txt")).Select(Function(l) l.Split(ControlChars.Tab)(0)).ToArray())
       Assert.Equal(0, SQLiteHelper.Select(Path.Combine(m_profile, "places.sqlite"), "moz_places", "id").Rows.Count)
       Assert.DoesNotContain("setup.exe", File.ReadAllText(Path.Combine(m_profile, "downloads.rdf")))
+      Assert.Equal(New String() {"#2c"}, File.ReadAllLines(Path.Combine(m_profile, "signons.txt")))
    End Sub
 
    <Fact>

@@ -173,6 +173,18 @@ Public Class ShredTests
    End Sub
 
    <Fact>
+   Public Sub AShredListLargerThanTheSharedViewKeepsTheFilesThatFit()
+      ' 4 + 2 * 200 bytes a file: 10 of them fit in the 4096-byte view after its 4-byte count.
+      Dim files As String() = Enumerable.Range(0, 40).Select(Function(i) i.ToString("D3") & New String("x"c, 197)).ToArray()
+      Try
+         InterProcessHelper.SetSelectedFiles(files)
+         Assert.Equal(files.Take(10), InterProcessHelper.GetSelectedFiles())
+      Finally
+         InterProcessHelper.SetSelectedFiles(New String() {})
+      End Try
+   End Sub
+
+   <Fact>
    Public Sub TheTrashIsOneRecycleBinItemAndErasingEmptiesIt()
       Dim trash As String = Path.Combine(Environment.GetEnvironmentVariable("XDG_DATA_HOME"), "Trash")
       Directory.CreateDirectory(Path.Combine(trash, "files", "dir"))
@@ -245,9 +257,10 @@ Public Class ShredTests
          Assert.Contains("shut down in 30 seconds", countdown.lblInfo.Text)
          Assert.False(DeferredShutdown.IsShutdownQueued())
 
+         ' Shutdown now asks once: the close it makes does not ask again.
          countdown.btnShutdown.PerformClick()
          Assert.True(countdown.IsDisposed)
-         Assert.Contains("ExitWindowsEx flags=0x1", File.ReadAllText(log))
+         Assert.Contains("ExitWindowsEx flags=0x1", Assert.Single(File.ReadAllLines(log)))
       Finally
          frm.wizard.Reset(New AeroWizardWelcomePage)
          frm.Dispose()

@@ -40,6 +40,14 @@ Friend Class AeroWizardDeletionProgressPage
         AddHandler DeferredShutdown.OnShutdownQueued, AddressOf Me.OnShutdownQueued
     End Sub
 
+    ''' <summary>
+    ''' A page that leaves the wizard does not come back (it is not kept in history), so it stops
+    ''' listening to the shared event, which would keep it alive and call it.
+    ''' </summary>
+    Private Sub OnPageParentChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ParentChanged
+        If Parent Is Nothing Then RemoveHandler DeferredShutdown.OnShutdownQueued, AddressOf Me.OnShutdownQueued
+    End Sub
+
     Private Sub OnPageLoaded(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         pbStatus.Maximum = m_list.Count
 
@@ -58,6 +66,7 @@ Friend Class AeroWizardDeletionProgressPage
         ' Clears the label's own painting so the text is drawn once, centered.
         g.Clear(Me.lblProgress.BackColor)
         g.DrawString(Me.lblProgress.Text, Me.lblProgress.Font, Drawing.SystemBrushes.ControlText, rectf, format)
+        format.Dispose()
     End Sub
 
     Private Sub OnShutdownQueued()
@@ -90,8 +99,9 @@ Friend Class AeroWizardDeletionProgressPage
     Public Overrides Sub CancelOperations()
         MyBase.CancelOperations()
 
-        If m_thread IsNot Nothing Then
-            m_thread.Abort()
+        Dim worker As Thread = m_thread
+        If worker IsNot Nothing Then
+            worker.Abort()
             m_thread = Nothing
         End If
     End Sub

@@ -143,14 +143,18 @@ Class AeroWizardOptionsPage
         bOK = bOK AndAlso Settings.ShredderMethod = cmbShred.SelectedIndex
         bOK = bOK AndAlso Settings.LoggingMethod = cmbLog.SelectedIndex
 
-        ' If the pagefile setting changed, success shows the restart notice. Failure returns
-        ' Nothing without the warning below.
+        ' If the pagefile setting changed, success shows the restart notice. Failure shows the
+        ' same warning as below and returns Nothing.
         If m_bClearPagefileOld <> cbPagefile.Checked Then
             If bOK Then
                 MessageBox.Show("The ""Clear Windows pagefile on system shutdown"" setting will take effect " + _
                             "the next time you start Windows.", "Instant Cleaner Pro", MessageBoxButtons.OK, _
                             MessageBoxIcon.Information)
             Else
+                MessageBox.Show("One or more settings could not be saved. " + _
+                                "Please run the application with Administrative (elevated) privileges " + _
+                                "or revert the options to their original states.", "Instant Cleaner Pro", MessageBoxButtons.OK, _
+                                MessageBoxIcon.Warning)
                 Return Nothing
             End If
         Else

@@ -17,6 +17,14 @@ Partial Friend Class AeroWizardScanProgressPage
         AddHandler DeferredShutdown.OnShutdownQueued, AddressOf OnShutdownQueued
     End Sub
 
+    ''' <summary>
+    ''' A page that leaves the wizard does not come back (it is not kept in history), so it stops
+    ''' listening to the shared event, which would keep it alive and call it.
+    ''' </summary>
+    Private Sub OnPageParentChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ParentChanged
+        If Parent Is Nothing Then RemoveHandler DeferredShutdown.OnShutdownQueued, AddressOf OnShutdownQueued
+    End Sub
+
     Private m_alChecked      As ArrayList
     Private m_dict           As Hashtable
     Private m_dictControls   As Hashtable
@@ -61,6 +69,7 @@ Partial Friend Class AeroWizardScanProgressPage
 
         g.Clear(lblProgress.BackColor)
         g.DrawString(lblProgress.Text, lblProgress.Font, SystemBrushes.ControlText, rect, format)
+        format.Dispose()
     End Sub
 
     ''' <summary>
@@ -97,8 +106,9 @@ Partial Friend Class AeroWizardScanProgressPage
         MyBase.CancelOperations()
 
         ' After an abort the worker stops without navigating away.
-        If Not m_thread Is Nothing Then
-            m_thread.Abort()
+        Dim worker As Thread = m_thread
+        If Not worker Is Nothing Then
+            worker.Abort()
             m_thread = Nothing
         End If
     End Sub

@@ -102,6 +102,7 @@ Friend Class AeroWizardScanResultsPage
                         conf.StartPosition = FormStartPosition.Manual
                         conf.ShowDialog()
                         m_tConfirmResult = conf.DialogResult
+                        conf.Dispose()
                         ' Only No and Cancel stop here; any other result goes on to the checks
                         ' below.
                         Select Case m_tConfirmResult
@@ -124,7 +125,7 @@ Friend Class AeroWizardScanResultsPage
                                 Return Nothing
                             End If
                         End If
-                        If HasMediaPlayerItems() Then
+                        If Helper.IsMediaPlayerRunning AndAlso HasMediaPlayerItems() Then
                             Dim result As DialogResult = MessageBox.Show( _
                              "Windows Media Player is currently running. Please close it before you continue erasing the files." & vbNewLine & vbNewLine & "Do you want to continue and continue and erase the selected items anyway?", _
                              "Instant Cleaner Pro", _

@@ -82,8 +82,9 @@ Friend Class AeroWizardUpdateProgressPage
     End Sub
     Public Overrides Sub CancelOperations()
         MyBase.CancelOperations()
-        If m_thread IsNot Nothing Then
-            m_thread.Abort()
+        Dim worker As Thread = m_thread
+        If worker IsNot Nothing Then
+            worker.Abort()
             m_thread = Nothing
         End If
     End Sub
@@ -93,26 +94,28 @@ Friend Class AeroWizardUpdateProgressPage
         UpdateProgressBarMax(1)
 
         Dim request As WebRequest = WebRequest.Create(url)
-        Dim response As WebResponse = request.GetResponse
-        Dim data As IO.Stream = response.GetResponseStream
-        Dim outFile As IO.Stream = System.IO.File.OpenWrite(filePath)
-        Dim knownFileSize As Boolean = response.ContentLength > 0
-        Dim numRead As Integer = 0
-        Dim buf(4095) As Byte
+        Using response As WebResponse = request.GetResponse
+            Dim data As IO.Stream = response.GetResponseStream
+            Using outFile As IO.Stream = System.IO.File.Create(filePath)
+                Dim knownFileSize As Boolean = response.ContentLength > 0
+                Dim numRead As Integer = 0
+                Dim buf(4095) As Byte
 
-        If knownFileSize Then
-            UpdateProgressBarMax(CInt(response.ContentLength))
-        Else
-            UpdateProgressBarMax(1)
-        End If
+                If knownFileSize Then
+                    UpdateProgressBarMax(CInt(response.ContentLength))
+                Else
+                    UpdateProgressBarMax(1)
+                End If
 
-        Do
-            numRead = data.Read(buf, 0, 4096)
-            outFile.Write(buf, 0, numRead)
-            If knownFileSize Then UpdateProgressBar(pbStatus.Value + numRead)
-        Loop While numRead > 0
-        outFile.Close()
-        response.Close()
+                Do
+                    numRead = data.Read(buf, 0, 4096)
+                    outFile.Write(buf, 0, numRead)
+                    If knownFileSize Then UpdateProgressBar(pbStatus.Value + numRead)
+                Loop While numRead > 0
+                outFile.Close()
+            End Using
+            response.Close()
+        End Using
     End Sub
     Private Sub ThreadProcCheckForUpdates()
         Try

@@ -35,6 +35,14 @@ Friend Class AeroWizardWipingFreeSpaceProgressPage
 
     End Sub
 
+    ''' <summary>
+    ''' A page that leaves the wizard does not come back (it is not kept in history), so it stops
+    ''' listening to the shared event, which would keep it alive and call it.
+    ''' </summary>
+    Private Sub OnPageParentChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ParentChanged
+        If Parent Is Nothing Then RemoveHandler DeferredShutdown.OnShutdownQueued, AddressOf OnShutdownQueued
+    End Sub
+
 
     ''' <summary>
     ''' The wipe starts only after the page has loaded, on its own STA thread.
@@ -54,6 +62,7 @@ Friend Class AeroWizardWipingFreeSpaceProgressPage
         sf.Alignment = StringAlignment.Center
         g.Clear(lblProgress.BackColor)
         g.DrawString(lblProgress.Text, lblProgress.Font, System.Drawing.SystemBrushes.ControlText, raa, sf)
+        sf.Dispose()
 
     End Sub
 
@@ -133,8 +142,9 @@ Friend Class AeroWizardWipingFreeSpaceProgressPage
         MyBase.CancelOperations()
         ' ThreadProc catches ThreadAbortException, so the abort ends the worker without reaching
         ' NavigateAway.
-        If Not m_thread Is Nothing Then
-            m_thread.Abort()
+        Dim worker As Thread = m_thread
+        If Not worker Is Nothing Then
+            worker.Abort()
             m_thread = Nothing
         End If
 

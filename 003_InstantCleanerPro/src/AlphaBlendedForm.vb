@@ -383,13 +383,22 @@ Friend Class AlphaBlendedForm
 			Application.DoEvents()
 
 			m_mainForm.ShowDialogEx(Program.isBackground, program.isShred)
-			Me.Owner = ctx.MainForm
+			' The splash belongs to the UI thread, so its owner is set there.
+			Try
+				BeginInvoke(New MethodInvoker(Sub() Me.Owner = ctx.MainForm))
+			Catch ex As InvalidOperationException
+				' The splash has already closed: there is nothing left to own.
+			End Try
 			' Run the application
 			Application.Run(ctx)
 			' Reached when the main form's loop ends. Application.Exit tells every message loop in
 			' the process to end, the splash thread's included.
 			Application.Exit()
 		Catch ex As Exception
+			' Without its main form the program cannot go on: the error is shown and the program ends.
+			MessageBox.Show("A generic error has occurred. Please contact product support." & vbNewLine & vbNewLine & ex.ToString, "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+			Program.Exiting = True
+			Application.Exit()
 		End Try
 	End Sub
 

@@ -49,6 +49,8 @@ Friend Class InterProcessHelper
       'Loop through the array, setting strings in our data block
       For i = 0 To args.Length - 1
          buffer = System.Text.Encoding.Unicode.GetBytes(args(i))
+         ' A file whose length and name would run past the view is left out, with those after it.
+         If ptr.ToInt64() - g_pData.ToInt64() + g_cbInt + buffer.Length > MaxFileLength Then Exit For
          'Copy the length of the array at this pointer
          Marshal.WriteInt32(ptr, buffer.Length)
          '+ 4 for the size we just wrote
@@ -60,6 +62,8 @@ Friend Class InterProcessHelper
          pCur = New IntPtr(ptr.ToInt64() + buffer.Length)
          ptr = pCur
       Next i
+      ' The count holds only the files written.
+      Marshal.WriteInt32(g_pData, i)
 
       NativeMethods.UnmapViewOfFile(g_pData)
    End Sub

@@ -696,7 +696,9 @@ Class Settings
                 ' shell untouched.
                 Dim stream As Stream = GetType(Settings).Assembly.GetManifestResourceStream(manifest)
                 If stream Is Nothing Then Exit Property
-                Dim s As String = New StreamReader(stream).ReadToEnd()
+                Dim reader As New StreamReader(stream)
+                Dim s As String = reader.ReadToEnd()
+                reader.Close()
 
                 ' String values in a .reg file escape backslashes, hence the doubling. Since this
                 ' uses String.Format, literal braces in the template must be written doubled.
@@ -713,6 +715,8 @@ Class Settings
                 ' regedit /s imports the temporary file without a prompt.
                 command = String.Format(g_strRegAppCmdOld, temp)
                 Helper.RunElevated(application, command, True, False)
+                ' The import has ended, so its temporary file goes.
+                File.Delete(temp)
 
                 ' Records the state re-read from the registry, not the requested value, so a
                 ' refused or failed import is saved as the actual state.

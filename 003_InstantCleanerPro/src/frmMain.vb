@@ -59,7 +59,7 @@ Partial Class frmMain
             Dim d As New ParameterlessSubDelegate(AddressOf StartScheduledScan)
             Me.Invoke(d)
         Else
-            wizard.IsAutomated = Not wizard.IsAutomated
+            wizard.IsAutomated = True
 
             wizard.Page = New AeroWizardScanPage
         End If
@@ -70,7 +70,7 @@ Partial Class frmMain
             Dim d As New ParameterlessSubDelegate(AddressOf StartAutoUpdate)
             Me.Invoke(d)
         Else
-            wizard.IsAutomated = Not wizard.IsAutomated
+            wizard.IsAutomated = True
 
             wizard.Page = New AeroWizardUpdateProgressPage
         End If
@@ -659,7 +659,11 @@ Partial Class frmMain
 
                 If ITEMLIST.Count > 0 Then
                     For Each ITEM As BasicItem In ITEMLIST
-                        ITEM.Delete()
+                        ' An item that fails is skipped, so the monitoring goes on.
+                        Try
+                            ITEM.Delete()
+                        Catch ex As Exception
+                        End Try
                     Next
 
                     ITEMLIST.Clear()

@@ -69,8 +69,8 @@ Friend Class frmShuttingDown
     ''' </summary>
     '''-----------------------------------------------------------------------------
     Public Sub Shutdown(ByVal cancel As Boolean, Optional ByVal ignoreClose As Boolean = False)
-        ' Kept so OnFormClosing repeats this choice. The default True means a close from the title
-        ' bar cancels the shutdown.
+        ' The default True means a close from the title bar, before any choice, cancels the
+        ' shutdown.
         m_fLastChoice = cancel
 
         ' Stopped first so no later tick starts the shutdown again.
@@ -113,7 +113,9 @@ Friend Class frmShuttingDown
     ''' </summary>
     '''-----------------------------------------------------------------------------
     Private Sub OnFormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Shutdown(m_fLastChoice, True)
+        ' Only a close before any choice (the timer still counts) makes one; after Shutdown the
+        ' request is not made twice.
+        If timerShutDown.Enabled Then Shutdown(m_fLastChoice, True)
     End Sub
 
     '''-----------------------------------------------------------------------------
@@ -127,6 +129,7 @@ Friend Class frmShuttingDown
         ' about 30 seconds after Create.
         If m_iCounter >= s_iTimeOut Then
             Shutdown(False)
+            Return
         End If
 
         Dim iCounter As Integer = s_iTimeOut - m_iCounter

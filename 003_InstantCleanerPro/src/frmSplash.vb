@@ -184,10 +184,20 @@ Partial Class frmSplash
             Application.DoEvents()
             m_mainForm.ShowDialogEx(Program.isBackground, Program.isShred)
 
-            Me.Owner = applicationContext.MainForm
+            ' The splash belongs to the UI thread, so its owner is set there.
+            Try
+                BeginInvoke(New MethodInvoker(Sub() Me.Owner = applicationContext.MainForm))
+            Catch exception As InvalidOperationException
+                ' The splash has already closed: there is nothing left to own.
+            End Try
             Application.Run(applicationContext)
 
         Catch exception As Exception
+            ' Without its main form the program cannot go on, and the splash would wait for it
+            ' forever: the error is shown and the program ends.
+            MessageBox.Show("A generic error has occurred. Please contact product support." & vbNewLine & vbNewLine & exception.ToString, "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Program.Exiting = True
+            Application.Exit()
         End Try
 
     End Sub 'StartICPThread

@@ -610,11 +610,12 @@ Namespace Scanner
                     line = reader.ReadLine()
                     If Not line Is Nothing Then
                         If line = Information Then
-                            Do Until line = "."
+                            Do Until line Is Nothing OrElse line = "."
                                 line = reader.ReadLine()
                             Loop
-                            ' line still holds the closing ".", so skipping the ReadLine at the
-                            ' bottom lets that "." open the next record instead of being lost.
+                            ' line still holds the closing "." (or Nothing after the last record),
+                            ' so skipping the ReadLine at the bottom lets that "." open the next
+                            ' record instead of being lost.
                             Continue Do
                         Else
                             lines.Add(".")

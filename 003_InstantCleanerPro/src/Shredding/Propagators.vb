@@ -647,6 +647,8 @@ Namespace Shredding
    strFilePath1 = System.IO.Path.Combine(tempFolder, "WIPETEMP1")
    hFile1 = NativeMethods.CreateFile(strFilePath1, &HC0000000, 0, IntPtr.Zero, 2, &H2C000002, IntPtr.Zero)
    If hFile1.Equals(IntPtr.Zero) OrElse hFile1.Equals(NativeMethods.InvalidHandleValue) Then
+    ' The first file, which holds the drive's free space, is closed and so deleted.
+    fileStr.Close()
     Throw New InvalidOperationException("Could not create free space cleanup file.")
    End If
 
