@@ -9,6 +9,7 @@ Public Class ExtensionTests
    Private Shared ReadOnly s_extDir As String = Path.Combine(Settings.ApplicationDirectory, "Extensions")
 
    Public Sub New()
+      EnsureFirstStart()
       ' Every plug-in enabled and none marked, as on a new machine; loaded as Program.Main and frmMain do.
       Registry.CurrentUser.DeleteSubKeyTree("Software\InstantCleaner Pro\Extensions", False)
       ExtensionSupport.Initialize()

@@ -14,6 +14,7 @@ Public Class ShredTests
    Private ReadOnly m_folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "shred-" & Guid.NewGuid().ToString("N"))
 
    Public Sub New()
+      EnsureFirstStart()
       Directory.CreateDirectory(m_folder)
    End Sub
 
@@ -30,7 +31,6 @@ Public Class ShredTests
 
    <Fact>
    Public Sub TaskPageShredsFilesAndAFolderWithTheMethodOfTheOptions()
-      EnsureFirstStart()
       Assert.True(Settings.CanTry, "The trial has ended in this sandbox.")
       Dim a As String = NewFile("a.doc", 100000)
       Dim b As String = NewFile("b.txt", 70000)
@@ -239,7 +239,6 @@ Public Class ShredTests
 
    <Fact>
    Public Sub ShutdownWhenCompletedEndsInTheCountdownWhoseShutdownIsOnlyRecorded()
-      EnsureFirstStart()
       Assert.True(Settings.CanTry, "The trial has ended in this sandbox.")
       Dim log As String = Environment.GetEnvironmentVariable("ICP_SHUTDOWN_LOG")
       File.Delete(log)

@@ -42,12 +42,15 @@ Friend Module TestSupport
    End Sub
 
    ''' <summary>
-   ''' Whether a first start recorded the trial: HasInstalledBefore, which it sets after the trial's
-   ''' dates and cleans. It closes its key each time: Mono keeps the values of a key that stays open,
-   ''' and would not see the program's writes.
+   ''' Whether a first start recorded the trial: HasInstalledBefore, and the cleans, which it writes
+   ''' after both dates (stored with an offset, never 0 once written). Mono writes a new key
+   ''' (HasInstalledBefore's) at once but a changed one 3 s later, so a program ended at
+   ''' HasInstalledBefore alone can leave a trial without its cleans. The raw values are read:
+   ''' CanTry and DaysRemaining end a trial whose dates they miss. Both close their key each time:
+   ''' Mono keeps the values of a key that stays open, and would not see the program's writes.
    ''' </summary>
    Public Function TrialRecorded() As Boolean
-      Return Program.HasInstalledBefore
+      Return Program.HasInstalledBefore AndAlso Settings.ReadInteger(Settings.CleansRemainingEntry) <> 0
    End Function
 
    ''' <summary>
@@ -74,7 +77,11 @@ Friend Module TestSupport
       Return f
    End Function
 
-   ''' <summary>The tests begin behind the trial, which the program's first start records.</summary>
+   ''' <summary>
+   ''' The tests begin behind the trial, which the program's first start records: each test class
+   ''' calls this first, as a page that reads the trial before that start (About, a plug-in's scan
+   ''' through CanTry) finds no dates and ends it.
+   ''' </summary>
    Public Sub EnsureFirstStart()
       If Not TrialRecorded() Then StartProgramUntil("", AddressOf TrialRecorded)
    End Sub

@@ -16,6 +16,7 @@ Public Class UpdateTests
    Private ReadOnly m_wizard As New AeroWizardContainer With {.Dock = DockStyle.Fill}
 
    Public Sub New()
+      EnsureFirstStart()
       Registry.CurrentUser.DeleteSubKeyTree("Software\InstantCleaner Pro\Extensions", False)
       ExtensionSupport.Initialize()
       ExtensionSupport.LoadExtensions()

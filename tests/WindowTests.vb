@@ -10,6 +10,10 @@ Imports Xunit
 Public Class WindowTests
    Private ReadOnly m_windows As String = Environment.GetEnvironmentVariable("ICP_WINDOWS")
 
+   Public Sub New()
+      EnsureFirstStart()
+   End Sub
+
    ''' <summary>Started with /BACKGROUND the window waits in the tray, minimized and hidden.</summary>
    Private Shared Function StartInTray() As frmMain
       ExtensionSupport.Initialize()
@@ -68,7 +72,6 @@ Public Class WindowTests
 
    <Fact>
    Public Sub TheUninstallersWindowEndsTheRunningProgram()
-      EnsureFirstStart()
       Dim window As String = Path.Combine(m_windows, "Uninstall")
       Using program As Process = StartProgram("")
          Try
@@ -84,7 +87,6 @@ Public Class WindowTests
 
    <Fact>
    Public Sub AnotherCopysShredStartLeavesThisStartsShredListEmpty()
-      EnsureFirstStart()
       InterProcessHelper.SetSelectedFiles(New String() {})
       If File.Exists(Logger.LogFilePath) Then File.Delete(Logger.LogFilePath)
       Settings.LoggingMethod = 1

@@ -14,6 +14,10 @@ Public Class WizardTests
    Private Const RunKey As String = "Software\Microsoft\Windows\CurrentVersion\Run"
    Private ReadOnly m_temp As String() = Directory.GetFiles(Path.GetTempPath())
 
+   Public Sub New()
+      EnsureFirstStart()
+   End Sub
+
    ''' <summary>The program leaves its .reg imports and update checks in %TEMP%, where later tests' scans look.</summary>
    Public Sub Dispose() Implements IDisposable.Dispose
       For Each temp As String In Directory.GetFiles(Path.GetTempPath()).Except(m_temp)
