@@ -256,7 +256,8 @@ Public Class ScanTests
          Assert.True(page.pnlInfo.Visible)
          Assert.True(File.Exists(Path.Combine(m_temp, "t4-a.tmp")))
       Finally
-         ' A new trial for the later tests.
+         ' A new trial for the later tests, once the window whose pages read the trial is gone.
+         m_main.Dispose()
          NewMachine()
          EnsureFirstStart()
       End Try

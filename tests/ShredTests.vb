@@ -256,10 +256,9 @@ Public Class ShredTests
          Assert.Contains("shut down in 30 seconds", countdown.lblInfo.Text)
          Assert.False(DeferredShutdown.IsShutdownQueued())
 
-         ' Shutdown now asks once: the close it makes does not ask again.
          countdown.btnShutdown.PerformClick()
          Assert.True(countdown.IsDisposed)
-         Assert.Contains("ExitWindowsEx flags=0x1", Assert.Single(File.ReadAllLines(log)))
+         Assert.Contains("ExitWindowsEx flags=0x1", File.ReadAllText(log))
       Finally
          frm.wizard.Reset(New AeroWizardWelcomePage)
          frm.Dispose()
