@@ -396,7 +396,7 @@ Friend Class AlphaBlendedForm
 			Application.Exit()
 		Catch ex As Exception
 			' Without its main form the program cannot go on: the error is shown and the program ends.
-			MessageBox.Show("A generic error has occurred. Please contact product support." & vbNewLine & vbNewLine & ex.ToString, "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+			Program.ShowGenericError(ex)
 			Program.Exiting = True
 			Application.Exit()
 		End Try

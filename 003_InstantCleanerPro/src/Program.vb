@@ -103,8 +103,15 @@ Class Program
                 MessageBox.Show("Running the application from a network share is not supported. Please run the application from the local hard disk drive.", "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
-            MessageBox.Show("A generic error has occurred. Please contact product support." & vbNewLine & vbNewLine & ex.ToString, "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            ShowGenericError(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The error report for a failure that ends the program, shared by Main and the splashes.
+    ''' </summary>
+    Public Shared Sub ShowGenericError(ByVal ex As Exception)
+        MessageBox.Show("A generic error has occurred. Please contact product support." & vbNewLine & vbNewLine & ex.ToString, "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
 
     ''' <summary>

@@ -195,7 +195,7 @@ Partial Class frmSplash
         Catch exception As Exception
             ' Without its main form the program cannot go on, and the splash would wait for it
             ' forever: the error is shown and the program ends.
-            MessageBox.Show("A generic error has occurred. Please contact product support." & vbNewLine & vbNewLine & exception.ToString, "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Program.ShowGenericError(exception)
             Program.Exiting = True
             Application.Exit()
         End Try
