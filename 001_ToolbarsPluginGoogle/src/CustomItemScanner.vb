@@ -20,13 +20,13 @@ Friend Class CustomItemScanner
 #Region "Scan Google Toolbar history"
     Friend Sub ScanGoogle(ByVal list As BasicItemList, Optional ByVal countDetected As Boolean = True)
         Try
-            Dim gtbHistory As String = "%AppData%\Google\Local Search History\google%2Eweb.w"
+            Dim gtbHistory As String = ScannerShared.GoogleHistoryPath
             ' Items store this expanded path in Details, and DeleteItem rewrites that file.
             gtbHistory = Environment.ExpandEnvironmentVariables(gtbHistory)
 
             If IO.File.Exists(gtbHistory) Then
                 Dim gtbhistoryStream As New BinaryReader(IO.File.OpenRead(gtbHistory))
-                Dim strTMP As String = ""
+                Dim entry As String = ""
 
 
                 ' Two bytes give one UTF-16 little-endian character.
@@ -39,19 +39,19 @@ Friend Class CustomItemScanner
                     ' LF separates entries. Empty segments from a leading or repeated LF produce
                     ' no item.
                     If ch = vbLf Then
-                        If strTMP.Length > 0 Then
-                            list.Add(New GoogleItem(strTMP, gtbHistory, ScannerShared.GoogleItemCategory))
+                        If entry.Length > 0 Then
+                            list.Add(New GoogleItem(entry, gtbHistory, ScannerShared.GoogleItemCategory))
                             If countDetected Then Statistics.FilesDetected += 1L
-                            strTMP = ""
+                            entry = ""
                         End If
                     Else
-                        strTMP &= ch
+                        entry &= ch
                     End If
                 End While
 
                 ' The last entry has no trailing LF, so it is added after the loop.
-                If strTMP.Length > 0 Then
-                    list.Add(New GoogleItem(strTMP, gtbHistory, ScannerShared.GoogleItemCategory))
+                If entry.Length > 0 Then
+                    list.Add(New GoogleItem(entry, gtbHistory, ScannerShared.GoogleItemCategory))
                     If countDetected = True Then
                         Statistics.FilesDetected += 1L
 

@@ -34,18 +34,17 @@ Friend Class GoogleItem
             'If target file not exists, break...
             If Not IO.File.Exists(Details) Then Exit Function
 
-            Dim originalGoogleHistory As New CustomItemScanner
+            Dim scanner As New CustomItemScanner
             Dim scanResult As New BasicItemList
 
 
             ' Read all entries before File.Create truncates the file below. Passing False keeps
             ' this rescan out of the detection statistics.
-            originalGoogleHistory.ScanGoogle(scanResult, False)
+            scanner.ScanGoogle(scanResult, False)
 
             Dim searchListBinaryWriter As New BinaryWriter(IO.File.Create(Details))
 
-            Dim defSplitString As String = Microsoft.VisualBasic.vbLf.ToString
-            Dim defSplitStringByte As Byte() = System.Text.UnicodeEncoding.Unicode.GetBytes(defSplitString)
+            Dim defSplitStringByte As Byte() = System.Text.UnicodeEncoding.Unicode.GetBytes(vbLf)
 
             Dim strLine As Byte()
 
