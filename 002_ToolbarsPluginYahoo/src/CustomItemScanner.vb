@@ -31,17 +31,16 @@ Class CustomItemScanner
                 Registry.CurrentUser.OpenSubKey(ScannerShared.YahooKey)
 
             If Not regkey Is Nothing Then
-                For Each keyname As String In regkey.GetValueNames()
-                    Dim key As String = CType(regkey.GetValue(keyname, String.Empty), String)
+                For Each valueName As String In regkey.GetValueNames()
+                    Dim value As String = CType(regkey.GetValue(valueName, String.Empty), String)
                     ' Values of one character or less are skipped. Longer values are cut at the
                     ' first ChrW(1), so "abc" & ChrW(1) & "x" lists "abc".
-                    If key.Length > 1 Then
-                        Dim tokens = key.Split(Microsoft.VisualBasic.ChrW(1))
-                        key = tokens(0)
+                    If value.Length > 1 Then
+                        value = value.Split(Microsoft.VisualBasic.ChrW(1))(0)
                         ' A value that starts with ChrW(1) leaves an empty first token and is not
                         ' listed.
-                        If key.Length > 0 Then
-                            list.Add(New YahooItem(key, regkey.Name, keyname, ScannerShared.YahooItemCategory))
+                        If value.Length > 0 Then
+                            list.Add(New YahooItem(value, regkey.Name, valueName, ScannerShared.YahooItemCategory))
                             InstantCleanerPro.Statistics.RegistryEntriesDetected += 1
                         End If
                     End If

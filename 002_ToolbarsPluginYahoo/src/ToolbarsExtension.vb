@@ -14,22 +14,22 @@ Public Class ToolbarsExtension
 
     Public Sub Initialize(ByVal isEnabled As Boolean) Implements IExtension.Initialize
         If isEnabled Then
-            Dim cis As New CustomItemScanner()
+            Dim scanner As New CustomItemScanner()
             ' The resource name is the namespace plus the file name. A name that does not match
             ' gives Nothing, and the logo cannot be built.
-            Dim s As IO.Stream = GetType(ToolbarsExtension).Assembly.GetManifestResourceStream("ToolbarsPluginYahoo.Logo.png")
-            Dim sec As ScanSection = New ScanSection("&Toolbar History")
+            Dim logoStream As IO.Stream = GetType(ToolbarsExtension).Assembly.GetManifestResourceStream("ToolbarsPluginYahoo.Logo.png")
+            Dim section As ScanSection = New ScanSection("&Toolbar History")
             ' The stream is left open because a Bitmap read from a stream needs it for as long as
             ' the image lives.
-            sec.Logo = Bitmap.FromStream(s)
+            section.Logo = Bitmap.FromStream(logoStream)
 
             ' Set this before any scan. Scan compares against this one instance, and every
             ' YahooItem carries it.
-            ScannerShared.YahooItemCategory = New ItemCategory("&Yahoo Toolbar", "cbYah", cis, True)
+            ScannerShared.YahooItemCategory = New ItemCategory("&Yahoo Toolbar", "cbYah", scanner, True)
 
-            sec.Categories.Add(ScannerShared.YahooItemCategory)
+            section.Categories.Add(ScannerShared.YahooItemCategory)
 
-            m_sections.Add(sec)
+            m_sections.Add(section)
         End If
     End Sub
 
@@ -37,10 +37,10 @@ Public Class ToolbarsExtension
     ''' Disposes each logo, then empties the section list.
     ''' </summary>
     Public Sub Destroy() Implements IExtension.Destroy
-        Dim sec As ScanSection
-        For Each sec In Sections
-            sec.Logo.Dispose()
-            sec.Logo = Nothing
+        Dim section As ScanSection
+        For Each section In Sections
+            section.Logo.Dispose()
+            section.Logo = Nothing
         Next
         Sections.Clear()
     End Sub

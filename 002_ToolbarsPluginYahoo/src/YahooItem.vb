@@ -19,14 +19,14 @@ Friend Class YahooItem
 #Region "Public Subs"
 
     Public Sub New(ByVal name As String, ByVal key As String, ByVal entry As String, ByVal category As ItemCategory)
-        Originalstring = name
+        OriginalString = name
         Information = name
         ' For example "HKEY_CURRENT_USER\Software\Yahoo\Companion\SearchHistory --> 0".
         Details = String.Format("{0} --> {1}", key, entry)
 
 
         Me.Category = category
-        Categoryicon = ItemCategoryIcon.ApplicationData
+        CategoryIcon = ItemCategoryIcon.ApplicationData
 
 
         m_strEntry = entry
@@ -55,9 +55,7 @@ Friend Class YahooItem
 #Region "Private Functions"
     Private Function DeleteItem() As Boolean
         Try
-            ' This path must match ScannerShared.YahooKey, or deletes target a different key from
-            ' the one scanned.
-            Using regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Yahoo\Companion\SearchHistory", True)
+            Using regkey As RegistryKey = Registry.CurrentUser.OpenSubKey(ScannerShared.YahooKey, True)
                 ' If the value is missing this throws and is swallowed, so the removed count rises
                 ' only after a real delete.
                 regkey.DeleteValue(m_strEntry, True)
