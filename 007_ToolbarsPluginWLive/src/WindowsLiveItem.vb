@@ -39,13 +39,13 @@ Class WindowsLiveItem
     Private Function DeleteItem() As Boolean
         Try
 
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\MSN Apps\SearchBox", True)
+            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(ScannerShared.MsnSearchBoxKey, True)
 
             Dim entries() As String = New String() {}
             Dim newValues As ArrayList = New ArrayList()
             ' If History is missing, the empty default makes the rewrite below store an empty
             ' list.
-            entries = CType(key.GetValue("History", entries), String())
+            entries = CType(key.GetValue(ScannerShared.MsnSearchBoxEntry, entries), String())
 
             Dim value As String
             For Each value In entries
@@ -59,7 +59,7 @@ Class WindowsLiveItem
             Dim newEntries() As String = CType(newValues.ToArray(GetType(String)), String())
             ' The whole multi-string value is rewritten, and the remaining entries keep their
             ' order.
-            key.SetValue("History", newEntries)
+            key.SetValue(ScannerShared.MsnSearchBoxEntry, newEntries)
 
             key.Close()
 
