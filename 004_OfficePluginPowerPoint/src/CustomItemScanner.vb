@@ -49,10 +49,10 @@ Friend Class CustomItemScanner
         ' Each layout is tried for every version. A missing key adds nothing, so the order only
         ' decides the order of items in the list.
         For Each strVersion As String In versions
-            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeMRUFormat1Key, productName, strVersion)
-            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeMRUFormat2Key, productName, strVersion)
-            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeMRUFormat3Key, productName, strVersion)
-            ScanOfficeMRUHelperOld(list, category, ScannerShared.OfficeMRUFormat4Key, productName, strVersion)
+            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeFileMRUKeyFormat, productName, strVersion)
+            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeRecentFilesKeyFormat, productName, strVersion)
+            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeRecentFileListKeyFormat, productName, strVersion)
+            ScanOfficeMRUHelperOld(list, category, ScannerShared.OfficeDataKeyFormat, productName, strVersion)
         Next
     End Sub
 
@@ -63,26 +63,26 @@ Friend Class CustomItemScanner
             Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
                 If key IsNot Nothing Then
                     Dim names As String() = key.GetValueNames()
-                    Dim s As String
+                    Dim value As String
                     Dim i As Integer
 
-                    For Each subkeyName As String In names
+                    For Each valueName As String In names
                         ' A missing value reads as "", so an empty or blank entry is skipped and not
                         ' counted.
-                        s = CType(key.GetValue(subkeyName, ""), String).Trim()
+                        value = CType(key.GetValue(valueName, ""), String).Trim()
 
-                        If s.Length > 0 Then
+                        If value.Length > 0 Then
                             ' Only the text after the first '*' is kept, e.g. "x*C:\a.pptx" becomes
                             ' "C:\a.pptx". An entry without '*' is kept whole.
-                            i = s.IndexOf("*"c)
+                            i = value.IndexOf("*"c)
 
                             If i >= 0 Then
-                                s = s.Substring(i + 1)
+                                value = value.Substring(i + 1)
                             End If
 
                             ' Takes the shown text, the full key path and the value name, so each item
                             ' points at one value.
-                            list.Add(New RegistryItem(s, key.Name, subkeyName, category))
+                            list.Add(New RegistryItem(value, key.Name, valueName, category))
                             Statistics.RegistryEntriesDetected += 1
                         End If
                     Next
@@ -93,8 +93,7 @@ Friend Class CustomItemScanner
     End Sub
 
     Private Sub ScanOfficeMRUHelperNew(ByVal list As BasicItemList, ByVal category As ItemCategory, ByVal keyName As String, ByVal productName As String, ByVal strVersion As String)
-        Dim strRegKey As String = String.Format(keyName, strVersion, productName)
-        ScanOfficeMRUHelper(list, category, strRegKey)
+        ScanOfficeMRUHelper(list, category, String.Format(keyName, strVersion, productName))
     End Sub
 
     Private Sub ScanOfficeMRUHelperOld(ByVal list As BasicItemList, ByVal category As ItemCategory, ByVal keyName As String, ByVal productName As String, ByVal strVersion As String)
@@ -104,12 +103,12 @@ Friend Class CustomItemScanner
             Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(strRegKey)
                 ' In this layout one item stands for the whole "Settings" value. It is added only when
                 ' that value exists.
-                Dim subkeyName As String = "Settings"
+                Dim valueName As String = "Settings"
                 ' For example, "PowerPoint" gives the text "PowerPoint" File History with the quotes.
-                Dim s As String = String.Format("""{0}"" File History", productName)
+                Dim itemName As String = String.Format("""{0}"" File History", productName)
 
-                If key IsNot Nothing AndAlso key.GetValue(subkeyName, Nothing) IsNot Nothing Then
-                    list.Add(New RegistryItem(s, key.Name, subkeyName, category))
+                If key IsNot Nothing AndAlso key.GetValue(valueName, Nothing) IsNot Nothing Then
+                    list.Add(New RegistryItem(itemName, key.Name, valueName, category))
                     Statistics.RegistryEntriesDetected += 1
                 End If
             End Using

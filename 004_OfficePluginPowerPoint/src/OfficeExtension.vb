@@ -24,9 +24,9 @@ Public Class OfficeExtension
             ' The resource name must match the embedded logo's name, or the stream is Nothing and
             ' FromStream throws. The stream stays open because GDI+ reads from it while the image
             ' lives.
-            Dim s As IO.Stream = GetType(OfficeExtension).Assembly.GetManifestResourceStream("OfficePluginPowerPoint.Logo.png")
+            Dim logoStream As IO.Stream = GetType(OfficeExtension).Assembly.GetManifestResourceStream("OfficePluginPowerPoint.Logo.png")
             Dim section As New ScanSection("Microsoft &Office History")
-            section.Logo = System.Drawing.Image.FromStream(s)
+            section.Logo = System.Drawing.Image.FromStream(logoStream)
 
             ' Kept in the shared field so the scanner matches this category and reads the
             ' PowerPoint keys.

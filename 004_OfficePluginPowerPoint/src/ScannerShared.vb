@@ -10,10 +10,10 @@ Friend Class ScannerShared
     ''' {0} is the version subkey and {1} the product, e.g. "16.0" and "PowerPoint" give
     ''' "Software\Microsoft\Office\16.0\PowerPoint\File MRU".
     ''' </summary>
-    Public Const OfficeMRUFormat1Key As String = "Software\Microsoft\Office\{0}\{1}\File MRU"
-    Public Const OfficeMRUFormat2Key As String = "Software\Microsoft\Office\{0}\{1}\Recent Files"
-    Public Const OfficeMRUFormat3Key As String = "Software\Microsoft\Office\{0}\{1}\Recent File List"
-    Public Const OfficeMRUFormat4Key As String = "Software\Microsoft\Office\{0}\{1}\Data"
+    Public Const OfficeFileMRUKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\File MRU"
+    Public Const OfficeRecentFilesKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\Recent Files"
+    Public Const OfficeRecentFileListKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\Recent File List"
+    Public Const OfficeDataKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\Data"
 
     ''' <summary>
     ''' Shared so CustomItemScanner.Scan can tell which category it was given.
