@@ -46,10 +46,10 @@ Friend Class CustomItemScanner : Inherits ItemScanner
 
         ' Three MRU key layouts are read per version, then the Data key's Settings value.
         For Each version In versions
-            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeMRUFormat1Key, productName, version)
-            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeMRUFormat2Key, productName, version)
-            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeMRUFormat3Key, productName, version)
-            ScanOfficeMRUHelperOld(list, category, ScannerShared.OfficeMRUFormat4Key, productName, version)
+            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeFileMRUKeyFormat, productName, version)
+            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeRecentFilesKeyFormat, productName, version)
+            ScanOfficeMRUHelperNew(list, category, ScannerShared.OfficeRecentFileListKeyFormat, productName, version)
+            ScanOfficeMRUHelperOld(list, category, ScannerShared.OfficeDataKeyFormat, productName, version)
         Next
     End Sub
 
@@ -94,11 +94,7 @@ Friend Class CustomItemScanner : Inherits ItemScanner
     ' Helper function to scan MRU lists.
     '
     Private Sub ScanOfficeMRUHelperNew(ByVal list As BasicItemList, ByVal category As ItemCategory, ByVal keyName As String, ByVal productName As String, ByVal strVersion As String)
-        Dim strRegKey As String
-
-        strRegKey = String.Format(keyName, strVersion, productName)
-
-        ScanOfficeMRUHelper(list, category, strRegKey)
+        ScanOfficeMRUHelper(list, category, String.Format(keyName, strVersion, productName))
     End Sub
 
     '

@@ -9,10 +9,10 @@ Friend Class ScannerShared
     ''' {0} takes an Office version subkey name and {1} a product name, so "Excel" gives
     ''' Software\Microsoft\Office\&lt;version&gt;\Excel\File MRU.
     ''' </summary>
-    Public Const OfficeMRUFormat1Key As String = "Software\Microsoft\Office\{0}\{1}\File MRU"
-    Public Const OfficeMRUFormat2Key As String = "Software\Microsoft\Office\{0}\{1}\Recent Files"
-    Public Const OfficeMRUFormat3Key As String = "Software\Microsoft\Office\{0}\{1}\Recent File List"
-    Public Const OfficeMRUFormat4Key As String = "Software\Microsoft\Office\{0}\{1}\Data"
+    Public Const OfficeFileMRUKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\File MRU"
+    Public Const OfficeRecentFilesKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\Recent Files"
+    Public Const OfficeRecentFileListKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\Recent File List"
+    Public Const OfficeDataKeyFormat As String = "Software\Microsoft\Office\{0}\{1}\Data"
 
     Public Shared WordItemCategory As ItemCategory = Nothing
     ''' <summary>
