@@ -24,7 +24,7 @@ Class OutlookHistoryItem
 
         MyBase.OriginalString = String.Empty
 
-        Dim MessageCount As Integer = folder.Items.Count
+        Dim messageCount As Integer = folder.Items.Count
 
         ' With no separate parent, only the folder name is shown. Otherwise the label reads as
         ' parent name, a colon, then folder name.
@@ -35,7 +35,7 @@ Class OutlookHistoryItem
         End If
         ' For example, 1 gives "1 message" and 5 gives "5 messages".
         MyBase.Details = String.Format( _
-            "{0} {1}", MessageCount, IIf(MessageCount = 1, "message", "messages"))
+            "{0} {1}", messageCount, IIf(messageCount = 1, "message", "messages"))
 
         m_innerFolder = folder
         MyBase.Size = -1
