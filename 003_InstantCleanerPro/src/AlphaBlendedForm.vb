@@ -382,7 +382,7 @@ Friend Class AlphaBlendedForm
 			Application.EnableVisualStyles()
 			Application.DoEvents()
 
-			m_mainForm.ShowDialogEx(Program.isBackground, program.isShred)
+			m_mainForm.ShowDialogEx(Program.isBackground, Program.isShred)
 			' The splash belongs to the UI thread, so its owner is set there.
 			Try
 				BeginInvoke(New MethodInvoker(Sub() Me.Owner = ctx.MainForm))
