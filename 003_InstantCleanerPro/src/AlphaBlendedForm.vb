@@ -162,7 +162,7 @@ Friend Class AlphaBlendedForm
 	' Calls SetBitmap using full opacity
 	Friend Sub SetBitmap(ByVal bitmap As Bitmap)
 		' 255 as SourceConstantAlpha leaves each pixel's own alpha unchanged.
-		SetBitmap(CType(bitmap, Image), 255)
+		SetBitmap(bitmap, 255)
 	End Sub
 
 	' Used to animate the form forward or backward

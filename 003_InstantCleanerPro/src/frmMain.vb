@@ -38,8 +38,8 @@ Partial Class frmMain
 
     Private m_clrActive As Color = Color.White
     Private m_clrInactive As Color = Color.White
-    Private m_clrTransparent As Color = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer))
-    Private m_clrBackground As Color = CType(System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(240, Byte), Integer)), System.Drawing.Color)
+    Private m_clrTransparent As Color = Color.FromArgb(0)
+    Private m_clrBackground As Color = Color.FromArgb(240, 240, 240)
 
     Public Sub UpdateUI(ByVal dwmChange As Boolean, Optional ByVal themeChange As Boolean = False)
     End Sub
