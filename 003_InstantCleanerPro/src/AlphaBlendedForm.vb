@@ -149,7 +149,7 @@ Friend Class AlphaBlendedForm
 		' WM_NCHITTEST or WM_NCLBUTTONDBLCLK
 		If m.Msg = &H84 OrElse m.Msg = &HA3 Then
 			' Report HTCAPTION for every point of the form
-			m.Result = New System.IntPtr(2)
+			m.Result = NativeMethods.HTCAPTION
 			' Returning without the base call keeps HTCAPTION as the result. It also keeps the
 			' system from acting on a caption double-click.
 			Exit Sub
