@@ -107,7 +107,7 @@ Friend Class AlphaBlendedForm
 	''' The interval is 2500 ms. AnimateForm flips Enabled at its end, so the timer runs only
 	''' between the fade-in and the first tick.
 	''' </summary>
-	Private t As New System.Windows.Forms.Timer
+	Private m_closeTimer As New System.Windows.Forms.Timer
 	' This is the main form instance
 	Private m_mainForm As frmMain = Nothing
 	' The bitmap to paint
@@ -130,9 +130,9 @@ Friend Class AlphaBlendedForm
 		InitializeComponent()
 
 		' Set the timer to close the splash after some seconds
-		t.Interval = 2500
+		m_closeTimer.Interval = 2500
 		' The timer is not started here. The toggle at the end of the fade-in call turns it on.
-		AddHandler t.Tick, AddressOf Me.t_Tick
+		AddHandler m_closeTimer.Tick, AddressOf Me.OnCloseTimerTick
 		' Show the initial layered form
 		Show()
 
@@ -261,13 +261,11 @@ Friend Class AlphaBlendedForm
 
 				' Launch the main form thread once the splash has faded in
 				If fadeIn Then
-					' This local t is scoped to the If block. The t used below is still the timer
-					' field.
-					Dim t As Thread = New Thread(New ThreadStart(AddressOf StartICPThread))
+					Dim mainFormThread As Thread = New Thread(New ThreadStart(AddressOf StartICPThread))
 					' Windows Forms needs a single-threaded apartment, and the state must be set
 					' before Start.
-					t.ApartmentState = ApartmentState.STA
-					t.Start()
+					mainFormThread.ApartmentState = ApartmentState.STA
+					mainFormThread.Start()
 				End If
 
 			End If
@@ -275,15 +273,15 @@ Friend Class AlphaBlendedForm
 		End If
 
 		' Only alter the time if the form wasn't closing
-		If t.Interval <> 1 Then
+		If m_closeTimer.Interval <> 1 Then
 			' The fade-out turns the timer back on. Its next tick only stops it, because
 			' m_alreadyClosed is already set.
-			t.Enabled = Not t.Enabled
+			m_closeTimer.Enabled = Not m_closeTimer.Enabled
 
-			If t.Enabled Then
-				t.Start()
+			If m_closeTimer.Enabled Then
+				m_closeTimer.Start()
 			Else
-				t.Stop()
+				m_closeTimer.Stop()
 			End If
 		End If
 	End Sub
@@ -358,10 +356,10 @@ Friend Class AlphaBlendedForm
 #Region "Events and Procedures"
 
 	' The Timer closes the splash with the fade out animation
-	Private Sub t_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub OnCloseTimerTick(ByVal sender As Object, ByVal e As System.EventArgs)
 		' Stopped first, so no further tick arrives while the fade-out runs.
-		t.Stop()
-		t.Enabled = False
+		m_closeTimer.Stop()
+		m_closeTimer.Enabled = False
 
 		If m_isAnimating = False AndAlso m_alreadyClosed = False Then
 			m_alreadyClosed = True
