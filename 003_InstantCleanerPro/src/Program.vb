@@ -15,7 +15,7 @@ Class Program
     Private Shared s_bFrmIsClosed As Boolean = False
     Public Declare Auto Function FindWindow Lib "User32" Alias "FindWindow" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpszClass As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpszWindow As String) As IntPtr
 
-    Private Shared ac As New ApplicationContext()
+    Private Shared appContext As New ApplicationContext()
 
 #End Region
 
@@ -95,10 +95,10 @@ Class Program
                 Dim uninstallThread As New Thread(AddressOf StartUninstallCheckThread)
                 uninstallThread.Start()
 
-                ac.MainForm = New AlphaBlendedForm()
-                ac.MainForm.Show()
+                appContext.MainForm = New AlphaBlendedForm()
+                appContext.MainForm.Show()
 
-                Application.Run(ac)
+                Application.Run(appContext)
             Else
                 MessageBox.Show("Running the application from a network share is not supported. Please run the application from the local hard disk drive.", "Instant Cleaner Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -122,8 +122,8 @@ Class Program
         'Also need to verify that application is not being run off network share
 
         Try
-            Dim temp As New Security.PermissionSet(Security.Permissions.PermissionState.Unrestricted)
-            temp.Demand()
+            Dim permissions As New Security.PermissionSet(Security.Permissions.PermissionState.Unrestricted)
+            permissions.Demand()
         Catch ex As Security.SecurityException
             Return False
         End Try
