@@ -491,12 +491,9 @@ Partial Class frmMain
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        ' Handle border repainting
-        Dim b As Boolean = BorderHelper.OnNonClientAreaPaint(m, Me)
-
-        ' BorderHelper has already handled the message, so the base WndProc must not process it
-        ' again.
-        If b Then Exit Sub
+        ' Handle border repainting. When BorderHelper has already handled the message, the base
+        ' WndProc must not process it again.
+        If BorderHelper.OnNonClientAreaPaint(m, Me) Then Exit Sub
 
         Select Case m.Msg
             Case 132
