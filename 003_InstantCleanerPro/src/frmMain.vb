@@ -95,20 +95,20 @@ Partial Class frmMain
                 Dim startAt As Date = Settings.ScheduleScansTime
 
                 Dim NOW As Date = Date.Now
-                Dim weekDay As Integer = 0
+                Dim scanDOW As Integer = 0
                 ' DayOfWeek counts Sunday as 0. Mapping it to 7 gives Monday=1 through Sunday=7,
                 ' so both days use the same scale before subtracting.
-                Dim lastDOW As Integer = CInt(Date.Now.DayOfWeek)
+                Dim todayDOW As Integer = CInt(Date.Now.DayOfWeek)
 
-                If lastDOW = 0 Then lastDOW = 7 '// Crazy Americans
+                If todayDOW = 0 Then todayDOW = 7 '// Crazy Americans
 
-                weekDay = Settings.ScheduleScansDay
+                scanDOW = Settings.ScheduleScansDay
 
-                If weekDay = 0 Then weekDay = 7 '// Crazy Americans
+                If scanDOW = 0 Then scanDOW = 7 '// Crazy Americans
 
                 ' Days until the scheduled weekday, wrapped into 0..6. Example: today Friday (5),
                 ' scheduled Monday (1): 1 - 5 = -4, plus 7 gives 3.
-                Dim daysToAdd As Integer = weekDay - lastDOW
+                Dim daysToAdd As Integer = scanDOW - todayDOW
 
                 If daysToAdd < 0 Then
                     daysToAdd += 7
@@ -176,46 +176,46 @@ Partial Class frmMain
         Call NativeMethods.UnregisterHotKey(Me.Handle, 4098)
 
         If Not disposing Then
-            Dim recycleBinHotkey As Keys() = Settings.RecycleBinHotkey
+            Dim hotkey As Keys() = Settings.RecycleBinHotkey
 
             ' Element 0 holds the key and element 1 the modifiers. Keys.None in element 0 means no
             ' hotkey is set.
-            If recycleBinHotkey(0) <> Keys.None Then
-                Dim nVK As Integer = CType(recycleBinHotkey(0), Integer)
+            If hotkey(0) <> Keys.None Then
+                Dim nVK As Integer = CType(hotkey(0), Integer)
                 Dim fMod As Integer = 0
 
                 ' Keys modifier flags are converted to the RegisterHotKey modifier bits: Alt=1,
                 ' Control=2, Shift=4.
-                If (CInt(recycleBinHotkey(1)) And Keys.Alt) = Keys.Alt Then
+                If (CInt(hotkey(1)) And Keys.Alt) = Keys.Alt Then
                     fMod = fMod Or 1
                 End If
 
-                If (CInt(recycleBinHotkey(1)) And Keys.Shift) = Keys.Shift Then
+                If (CInt(hotkey(1)) And Keys.Shift) = Keys.Shift Then
                     fMod = fMod Or 4
                 End If
 
-                If (CInt(recycleBinHotkey(1)) And Keys.Control) = Keys.Control Then
+                If (CInt(hotkey(1)) And Keys.Control) = Keys.Control Then
                     fMod = fMod Or 2
                 End If
 
                 Call NativeMethods.RegisterHotKey(Me.Handle, 4097, fMod, nVK)
             End If
 
-            recycleBinHotkey = Settings.GlobalHotkey
+            hotkey = Settings.GlobalHotkey
 
-            If recycleBinHotkey(0) <> Keys.None Then
-                Dim nVK As Integer = CType(recycleBinHotkey(0), Integer)
+            If hotkey(0) <> Keys.None Then
+                Dim nVK As Integer = CType(hotkey(0), Integer)
                 Dim fMod As Integer = 0
 
-                If (CInt(recycleBinHotkey(1)) And Keys.Alt) = Keys.Alt Then
+                If (CInt(hotkey(1)) And Keys.Alt) = Keys.Alt Then
                     fMod = fMod Or 1
                 End If
 
-                If (CInt(recycleBinHotkey(1)) And Keys.Shift) = Keys.Shift Then
+                If (CInt(hotkey(1)) And Keys.Shift) = Keys.Shift Then
                     fMod = fMod Or 4
                 End If
 
-                If (CInt(recycleBinHotkey(1)) And Keys.Control) = Keys.Control Then
+                If (CInt(hotkey(1)) And Keys.Control) = Keys.Control Then
                     fMod = fMod Or 2
                 End If
 
@@ -620,38 +620,38 @@ Partial Class frmMain
 
     Private Sub MonitoringThreadProc()
         Try
-            Dim bIE_ As Boolean
-            Dim bFF_ As Boolean
-            Dim bIE As Boolean = Helper.IsInternetExplorerRunning()
-            Dim bFF As Boolean = Helper.IsFireFoxRunning()
+            Dim bIERunning As Boolean
+            Dim bFFRunning As Boolean
+            Dim bIEWasRunning As Boolean = Helper.IsInternetExplorerRunning()
+            Dim bFFWasRunning As Boolean = Helper.IsFireFoxRunning()
             Dim ITEMLIST As New BasicItemList
 
             While True
-                bIE_ = Helper.IsInternetExplorerRunning()
-                bFF_ = Helper.IsFireFoxRunning()
+                bIERunning = Helper.IsInternetExplorerRunning()
+                bFFRunning = Helper.IsFireFoxRunning()
 
                 ' Browser history is only cleared on the running-to-closed transition, when its
                 ' files are no longer in use. A browser that starts up only updates the stored
                 ' state.
-                If bIE <> bIE_ Then
-                    If bIE Then
+                If bIEWasRunning <> bIERunning Then
+                    If bIEWasRunning Then
                         Statistics.TotalScans += 1
 
                         InstantCleanerPro.ItemHelper.GetAddressBarHistory(ITEMLIST)
                         InstantCleanerPro.ItemHelper.GetInternetExplorerCacheItems(ITEMLIST, False, True)
                     End If
 
-                    bIE = bIE_
+                    bIEWasRunning = bIERunning
                 End If
 
-                If bFF <> bFF_ Then
-                    If bFF Then
+                If bFFWasRunning <> bFFRunning Then
+                    If bFFWasRunning Then
                         Statistics.TotalScans += 1
 
                         InstantCleanerPro.ItemHelper.GetFireFoxHistory(ITEMLIST)
                     End If
 
-                    bFF = bFF_
+                    bFFWasRunning = bFFRunning
                 End If
 
                 If ITEMLIST.Count > 0 Then
