@@ -132,10 +132,10 @@ Friend Class frmShuttingDown
             Return
         End If
 
-        Dim iCounter As Integer = s_iTimeOut - m_iCounter
+        Dim iSecondsLeft As Integer = s_iTimeOut - m_iCounter
         ' A count of 1 reads "1 second"; a count of 2 or more reads "seconds".
         lblInfo.Text = "The process is completed. Windows will shut down in " _
-        & iCounter.ToString & " second" & CStr(IIf(iCounter > 1, "s", "")) & "."
+        & iSecondsLeft.ToString & " second" & CStr(IIf(iSecondsLeft > 1, "s", "")) & "."
         m_iCounter += 1
 
     End Sub
