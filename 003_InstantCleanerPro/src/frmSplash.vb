@@ -19,7 +19,7 @@ Partial Class frmSplash
     ''' <summary>
     ''' Used as Timer.Interval, which is in milliseconds, so this is one second.
     ''' </summary>
-    Private Const g_secsShowForm As Integer = 1000
+    Private Const ShowFormInterval As Integer = 1000
 
     Private m_mainForm As frmMain = Nothing
     Private m_formStatus As FormStatus = FormStatus.Opening
@@ -124,7 +124,7 @@ Partial Class frmSplash
             ' If this is the first time we're called, we need to set the Timer
             ' interval.  Otherwise, we need to check if it's time to show the
             ' next form.
-            If (splashTimer.Interval = g_secsShowForm) Then
+            If (splashTimer.Interval = ShowFormInterval) Then
                 ' If already showed thte next form, check if the next form is displayed on
                 ' screen.  If it's displayed, we need to close this splash form.
                 If (m_shownMainForm) Then
@@ -160,7 +160,7 @@ Partial Class frmSplash
             Else
                 ' We need to set the Interval of the Timer for the splash form to wait so 
                 ' that the user sees it.  This helps improves the User Interface experience.
-                splashTimer.Interval = g_secsShowForm
+                splashTimer.Interval = ShowFormInterval
             End If
         End If
 
