@@ -172,8 +172,8 @@ Partial Class frmMain
     Private Sub UpdateHotkey(Optional ByVal disposing As Boolean = False)
         ' Both ids are released first, so a changed or cleared key setting does not leave the old
         ' combination registered.
-        Call NativeMethods.UnregisterHotKey(Me.Handle, 4097)
-        Call NativeMethods.UnregisterHotKey(Me.Handle, 4098)
+        Call NativeMethods.UnregisterHotKey(Me.Handle, Constants.RecycleBinHotkeyId)
+        Call NativeMethods.UnregisterHotKey(Me.Handle, Constants.GlobalHotkeyId)
 
         If Not disposing Then
             Dim hotkey As Keys() = Settings.RecycleBinHotkey
@@ -198,7 +198,7 @@ Partial Class frmMain
                     fMod = fMod Or 2
                 End If
 
-                Call NativeMethods.RegisterHotKey(Me.Handle, 4097, fMod, nVK)
+                Call NativeMethods.RegisterHotKey(Me.Handle, Constants.RecycleBinHotkeyId, fMod, nVK)
             End If
 
             hotkey = Settings.GlobalHotkey
@@ -219,7 +219,7 @@ Partial Class frmMain
                     fMod = fMod Or 2
                 End If
 
-                Call NativeMethods.RegisterHotKey(Me.Handle, 4098, fMod, nVK)
+                Call NativeMethods.RegisterHotKey(Me.Handle, Constants.GlobalHotkeyId, fMod, nVK)
             End If
         End If
     End Sub
@@ -543,13 +543,13 @@ Partial Class frmMain
                 ShowShreddingPages()
 
             Case 786
-                ' WParam carries the id given to RegisterHotKey in UpdateHotkey: 4097 empties the
-                ' recycle bin and 4098 cleans everything.
-                If m.WParam.ToInt64 = 4097 Then
+                ' WParam carries the id given to RegisterHotKey in UpdateHotkey: RecycleBinHotkeyId
+                ' empties the recycle bin and GlobalHotkeyId cleans everything.
+                If m.WParam.ToInt64 = Constants.RecycleBinHotkeyId Then
                     StartEmptyRecycleBin()
                 End If
 
-                If m.WParam.ToInt64 = 4098 Then
+                If m.WParam.ToInt64 = Constants.GlobalHotkeyId Then
                     StartCleanEverything()
                 End If
 
