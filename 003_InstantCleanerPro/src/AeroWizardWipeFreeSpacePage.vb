@@ -56,13 +56,13 @@ Friend Class AeroWizardWipeFreeSpacePage
         pt = New Point(0, 0)
         verticalMargin = 13
 
-        For Each dd As String In Environment.GetLogicalDrives()
+        For Each driveRoot As String In Environment.GetLogicalDrives()
 
             ' this bit checks the drive type, and will restrict the scan to only been available for hard drives.
-            If (NativeMethods.GetDriveType(dd) = 3) = True Then
+            If (NativeMethods.GetDriveType(driveRoot) = 3) = True Then
 
                 ctl = New AeroWizardDrive
-                ctl.Drive = dd
+                ctl.Drive = driveRoot
                 ' Both values are drive roots such as "C:\", so plain string equality marks the
                 ' system drive.
                 ctl.IsSystemDrive = (ctl.Drive = systemRoot)
@@ -91,11 +91,11 @@ Friend Class AeroWizardWipeFreeSpacePage
             ' ctl is the last drive added and is set here, since more than three were added. For
             ' example, with a page height of 170, a panel height of 132 and four 40 px drives: 170
             ' - 132 + 160 + 39 = 237, under the 300 cap.
-            Dim dh1 As Integer = Me.ClientSize.Height - Me.pnlDrives.Height + itemsCount * ctl.Height + (itemsCount - 1) * verticalMargin
+            Dim newHeight As Integer = Me.ClientSize.Height - Me.pnlDrives.Height + itemsCount * ctl.Height + (itemsCount - 1) * verticalMargin
 
-            dh1 = Math.Min(dh1, 300)
+            newHeight = Math.Min(newHeight, 300)
 
-            Me.ClientSize = New Size(Me.ClientSize.Width, dh1)
+            Me.ClientSize = New Size(Me.ClientSize.Width, newHeight)
 
         End If
 
