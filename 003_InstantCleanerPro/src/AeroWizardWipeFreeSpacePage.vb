@@ -59,7 +59,7 @@ Friend Class AeroWizardWipeFreeSpacePage
         For Each driveRoot As String In Environment.GetLogicalDrives()
 
             ' this bit checks the drive type, and will restrict the scan to only been available for hard drives.
-            If (NativeMethods.GetDriveType(driveRoot) = 3) = True Then
+            If NativeMethods.GetDriveType(driveRoot) = DriveType.Fixed Then
 
                 ctl = New AeroWizardDrive
                 ctl.Drive = driveRoot
