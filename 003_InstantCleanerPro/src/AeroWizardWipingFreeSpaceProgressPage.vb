@@ -113,20 +113,20 @@ Friend Class AeroWizardWipingFreeSpaceProgressPage
         If Double.IsNaN(dblEstimatedSeconds) OrElse Double.IsInfinity(dblEstimatedSeconds) Then
             Me.lblTime.Text = ""
         Else
-            Dim m_iSec As Long = CInt(dblEstimatedSeconds)
-            Dim m_iHour As Long, m_iMin As Long, m_iSecond As Long
+            Dim rest As Long = CInt(dblEstimatedSeconds)
+            Dim hours As Long, mins As Long, secs As Long
             ' For example, 3725 s splits into 1 hour, 2 mins and 5 secs. Parts that are zero are
             ' left out.
-            m_iSecond = m_iSec Mod 60L
-            m_iSec = Math.Floor(m_iSec / 60)
-            m_iMin = m_iSec Mod 60L
-            m_iSec = Math.Floor(m_iSec / 60)
-            m_iHour = m_iSec
+            secs = rest Mod 60L
+            rest = Math.Floor(rest / 60)
+            mins = rest Mod 60L
+            rest = Math.Floor(rest / 60)
+            hours = rest
 
             Dim str As String = ""
-            If m_iHour <> 0 Then str &= String.Format("{0} hour{1}", m_iHour, IIf(m_iHour = 1, "", "s")) & " "
-            If m_iMin <> 0 Then str &= String.Format("{0} min{1}", m_iMin, IIf(m_iMin = 1, "", "s")) & " "
-            If m_iSecond <> 0 Then str &= String.Format("{0} sec{1}", m_iSecond, IIf(m_iSecond = 1, "", "s"))
+            If hours <> 0 Then str &= String.Format("{0} hour{1}", hours, IIf(hours = 1, "", "s")) & " "
+            If mins <> 0 Then str &= String.Format("{0} min{1}", mins, IIf(mins = 1, "", "s")) & " "
+            If secs <> 0 Then str &= String.Format("{0} sec{1}", secs, IIf(secs = 1, "", "s"))
 
             str = str.Trim()
 
