@@ -57,11 +57,10 @@ Friend Class AeroWizardWipingFreeSpaceProgressPage
 
         Dim g As Graphics = e.Graphics
         Dim ra As New RectangleF(0, 0, Me.lblProgress.Width, Me.lblProgress.Height)
-        Dim raa As RectangleF = ra
         Dim sf As System.Drawing.StringFormat = System.Drawing.StringFormat.GenericDefault
         sf.Alignment = StringAlignment.Center
         g.Clear(lblProgress.BackColor)
-        g.DrawString(lblProgress.Text, lblProgress.Font, System.Drawing.SystemBrushes.ControlText, raa, sf)
+        g.DrawString(lblProgress.Text, lblProgress.Font, System.Drawing.SystemBrushes.ControlText, ra, sf)
         sf.Dispose()
 
     End Sub
