@@ -119,9 +119,9 @@ Friend Class AeroWizardUpdateProgressPage
     End Sub
     Private Sub ThreadProcCheckForUpdates()
         Try
-            Dim tmp As String = System.IO.Path.GetTempFileName
-            ThreadProcDownload(tmp, m_strUpdateInfoUrl)
-            HandleDataDownloaded(tmp, False, Nothing)
+            Dim tempFile As String = System.IO.Path.GetTempFileName
+            ThreadProcDownload(tempFile, m_strUpdateInfoUrl)
+            HandleDataDownloaded(tempFile, False, Nothing)
         Catch ex As Threading.ThreadAbortException
         Catch ex As Exception
             HandleDataDownloaded(Nothing, False, ex)
@@ -142,17 +142,17 @@ Friend Class AeroWizardUpdateProgressPage
                                                                fileCount, _
                                                                IIf(fileCount = 1, "", "s"))
             Dim tmpPath As String = Helper.GetTempPath()
-            Dim readed As Integer = 1
+            Dim fileNumber As Integer = 1
             For Each info As UpdateInfo In m_UpdateInfos
                 If info.Selected Then
                     For i As Integer = 0 To info.Files.Count - 1
                         Dim strDownloadUrl As String = info.Files(i)
-                        Dim tmp As String = Path.Combine(tmpPath, Path.GetFileName(strDownloadUrl))
+                        Dim localFile As String = Path.Combine(tmpPath, Path.GetFileName(strDownloadUrl))
 
-                        info.LocalFiles(i) = tmp
-                        UpdateStatus(String.Format(strFormatDownloading, readed))
-                        ThreadProcDownload(tmp, strDownloadUrl)
-                        readed += 1
+                        info.LocalFiles(i) = localFile
+                        UpdateStatus(String.Format(strFormatDownloading, fileNumber))
+                        ThreadProcDownload(localFile, strDownloadUrl)
+                        fileNumber += 1
                         Thread.Sleep(1000)
                     Next
                 End If
@@ -233,14 +233,14 @@ Friend Class AeroWizardUpdateProgressPage
                             Dim strFileNameLocal As String = IO.Path.GetFileName(strFileName)
                             targetFiles(i) = IO.Path.Combine(strDir, strFileNameLocal)
                         Next
-                        Dim m_op As New NativeMethods.ShellFileOperation
-                        m_op.Operation = NativeMethods.ShellFileOperation.FileOperations.FO_COPY
-                        m_op.OperationFlags = m_op.OperationFlags Or NativeMethods.ShellFileOperation.ShellFileOperationFlags.FOF_NOCONFIRMMKDIR
-                        m_op.OperationFlags = m_op.OperationFlags Or NativeMethods.ShellFileOperation.ShellFileOperationFlags.FOF_RENAMEONCOLLISION
-                        m_op.OwnerWindow = ParentForm.Handle
-                        m_op.SourceFiles = files
-                        m_op.DestFiles = targetFiles
-                        If m_op.DoOperation Then
+                        Dim fileOp As New NativeMethods.ShellFileOperation
+                        fileOp.Operation = NativeMethods.ShellFileOperation.FileOperations.FO_COPY
+                        fileOp.OperationFlags = fileOp.OperationFlags Or NativeMethods.ShellFileOperation.ShellFileOperationFlags.FOF_NOCONFIRMMKDIR
+                        fileOp.OperationFlags = fileOp.OperationFlags Or NativeMethods.ShellFileOperation.ShellFileOperationFlags.FOF_RENAMEONCOLLISION
+                        fileOp.OwnerWindow = ParentForm.Handle
+                        fileOp.SourceFiles = files
+                        fileOp.DestFiles = targetFiles
+                        If fileOp.DoOperation Then
                             For Each info As UpdateInfo In m_UpdateInfos
                                 If info.Selected AndAlso info.IsExtension Then
                                     Dim ext As Extensibility.IExtension = CType(info.Tag, Extensibility.IExtension)
