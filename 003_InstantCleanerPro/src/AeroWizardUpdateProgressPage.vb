@@ -229,9 +229,7 @@ Friend Class AeroWizardUpdateProgressPage
                         Dim targetFiles As String() = New String(extensions.Count - 1) {}
                         extensions.CopyTo(files)
                         For i As Integer = 0 To files.Length - 1
-                            Dim strFileName As String = files(i)
-                            Dim strFileNameLocal As String = IO.Path.GetFileName(strFileName)
-                            targetFiles(i) = IO.Path.Combine(strDir, strFileNameLocal)
+                            targetFiles(i) = IO.Path.Combine(strDir, IO.Path.GetFileName(files(i)))
                         Next
                         Dim fileOp As New NativeMethods.ShellFileOperation
                         fileOp.Operation = NativeMethods.ShellFileOperation.FileOperations.FO_COPY
