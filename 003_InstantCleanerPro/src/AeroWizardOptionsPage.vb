@@ -201,15 +201,15 @@ Class AeroWizardOptionsPage
         m_bIntegrateOld = Settings.IntegrateExplorer
         cbIntegrate.Checked = m_bIntegrateOld
 
-        Dim hkRecycle() As Keys = Settings.RecycleBinHotkey
-        tbRecycleKey.Hotkey = hkRecycle(0)
-        tbRecycleKey.HotkeyModifiers = hkRecycle(1)
+        Dim hkStored() As Keys = Settings.RecycleBinHotkey
+        tbRecycleKey.Hotkey = hkStored(0)
+        tbRecycleKey.HotkeyModifiers = hkStored(1)
         ' Keys.None means no hotkey. Checking the box fires the handler that enables the key box.
-        cbRecycleKey.Checked = hkRecycle(0) <> Keys.None
-        hkRecycle = Settings.GlobalHotkey
-        tbGlobalKey.Hotkey = hkRecycle(0)
-        tbGlobalKey.HotkeyModifiers = hkRecycle(1)
-        cbGlobalKey.Checked = hkRecycle(0) <> Keys.None
+        cbRecycleKey.Checked = hkStored(0) <> Keys.None
+        hkStored = Settings.GlobalHotkey
+        tbGlobalKey.Hotkey = hkStored(0)
+        tbGlobalKey.HotkeyModifiers = hkStored(1)
+        cbGlobalKey.Checked = hkStored(0) <> Keys.None
 
         cbSchedule.Checked = Settings.ScheduleScans
         cbShutdown.Checked = Settings.AutoShutdown
