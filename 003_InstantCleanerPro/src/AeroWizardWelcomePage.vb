@@ -9,9 +9,9 @@ Class AeroWizardWelcomePage
     ''' </summary>
     Public Overrides Function GetNextPage() As AeroWizardPage
         If (cbHide.Checked) Then
-            Settings.WriteInteger("ShowWelcomePage", 2)
+            Settings.WriteInteger(Settings.ShowWelcomePage, 2)
         Else
-            Settings.WriteInteger("ShowWelcomePage", 1)
+            Settings.WriteInteger(Settings.ShowWelcomePage, 1)
         End If
 
         Return New AeroWizardTaskPage()
@@ -19,7 +19,7 @@ Class AeroWizardWelcomePage
 
 
     Public Overrides Sub Reload()
-        Select Case Settings.ReadInteger("ShowWelcomePage")
+        Select Case Settings.ReadInteger(Settings.ShowWelcomePage)
             Case 1
                 cbHide.Checked = False
 

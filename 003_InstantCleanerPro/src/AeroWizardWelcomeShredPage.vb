@@ -11,9 +11,9 @@ Class AeroWizardWelcomeShredPage
 
     Public Overrides Function GetNextPage() As AeroWizardPage
         If cbHide.Checked Then
-            Settings.WriteInteger("ShowWelcomeShredPage", 2)
+            Settings.WriteInteger(Settings.ShowWelcomeShredPage, 2)
         Else
-            Settings.WriteInteger("ShowWelcomeShredPage", 1)
+            Settings.WriteInteger(Settings.ShowWelcomeShredPage, 1)
         End If
 
         Return New AeroWizardShredDetailsPage()
@@ -21,7 +21,7 @@ Class AeroWizardWelcomeShredPage
 
     Public Overrides Sub Reload()
         ' 1 shows the page, 2 skips it; other values leave the checkbox unchanged.
-        Select Case Settings.ReadInteger("ShowWelcomeShredPage")
+        Select Case Settings.ReadInteger(Settings.ShowWelcomeShredPage)
             Case 1
                 cbHide.Checked = False
 
