@@ -9,9 +9,9 @@ Class AeroWizardWelcomePage
     ''' </summary>
     Public Overrides Function GetNextPage() As AeroWizardPage
         If (cbHide.Checked) Then
-            Settings.WriteInteger(Settings.ShowWelcomePage, 2)
+            Settings.WriteInteger(Settings.ShowWelcomePage, Settings.DoNot)
         Else
-            Settings.WriteInteger(Settings.ShowWelcomePage, 1)
+            Settings.WriteInteger(Settings.ShowWelcomePage, Settings.Always)
         End If
 
         Return New AeroWizardTaskPage()
@@ -20,10 +20,10 @@ Class AeroWizardWelcomePage
 
     Public Overrides Sub Reload()
         Select Case Settings.ReadInteger(Settings.ShowWelcomePage)
-            Case 1
+            Case Settings.Always
                 cbHide.Checked = False
 
-            Case 2
+            Case Settings.DoNot
                 cbHide.Checked = True
                 ' Skip only on first display, so the choice can still be changed later.
                 If IsFirstTime Then

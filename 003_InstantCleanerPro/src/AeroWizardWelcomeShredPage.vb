@@ -11,9 +11,9 @@ Class AeroWizardWelcomeShredPage
 
     Public Overrides Function GetNextPage() As AeroWizardPage
         If cbHide.Checked Then
-            Settings.WriteInteger(Settings.ShowWelcomeShredPage, 2)
+            Settings.WriteInteger(Settings.ShowWelcomeShredPage, Settings.DoNot)
         Else
-            Settings.WriteInteger(Settings.ShowWelcomeShredPage, 1)
+            Settings.WriteInteger(Settings.ShowWelcomeShredPage, Settings.Always)
         End If
 
         Return New AeroWizardShredDetailsPage()
@@ -22,10 +22,10 @@ Class AeroWizardWelcomeShredPage
     Public Overrides Sub Reload()
         ' 1 shows the page, 2 skips it; other values leave the checkbox unchanged.
         Select Case Settings.ReadInteger(Settings.ShowWelcomeShredPage)
-            Case 1
+            Case Settings.Always
                 cbHide.Checked = False
 
-            Case 2
+            Case Settings.DoNot
                 cbHide.Checked = True
                 ' Skip only on first display, so Back still reaches the page.
                 If IsFirstTime Then
