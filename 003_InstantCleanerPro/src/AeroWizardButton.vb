@@ -1,13 +1,13 @@
 ''' <summary>
-''' The small toggle of a slide panel: Toggle1 (expanded) draws an arrow up, Toggle2 (collapsed)
+''' The small toggle of a slide panel: Expanded draws an arrow up, Collapsed
 ''' an arrow down.
 ''' </summary>
 Public Class AeroWizardButton
     Inherits Control
 
     Public Enum ButtonTypes
-        Toggle1
-        Toggle2
+        Expanded
+        Collapsed
     End Enum
 
     Private m_type As ButtonTypes
@@ -34,7 +34,7 @@ Public Class AeroWizardButton
         e.Graphics.DrawRectangle(Pens.SteelBlue, r.X, r.Y, r.Width - 1, r.Height - 1)
         Dim cx As Integer = Width \ 2, cy As Integer = Height \ 2
         Dim pts() As Point
-        If m_type = ButtonTypes.Toggle1 Then
+        If m_type = ButtonTypes.Expanded Then
             pts = New Point() {New Point(cx - 3, cy + 2), New Point(cx + 3, cy + 2), New Point(cx, cy - 2)}
         Else
             pts = New Point() {New Point(cx - 3, cy - 2), New Point(cx + 3, cy - 2), New Point(cx, cy + 2)}

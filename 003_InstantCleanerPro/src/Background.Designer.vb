@@ -24,7 +24,7 @@ Partial Class AeroWizardToggler
         'btnToggle
         '
         Me.btnToggle.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
-        Me.btnToggle.ButtonType = InstantCleanerPro.AeroWizardButton.ButtonTypes.Toggle1
+        Me.btnToggle.ButtonType = InstantCleanerPro.AeroWizardButton.ButtonTypes.Expanded
         Me.btnToggle.Location = New System.Drawing.Point(324, 4)
         Me.btnToggle.Name = "btnToggle"
         Me.btnToggle.Size = New System.Drawing.Size(15, 15)

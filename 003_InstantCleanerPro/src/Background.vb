@@ -52,18 +52,18 @@ Friend Class AeroWizardToggler
     End Sub
 
     ''' <summary>
-    ''' hidden is True when the button shows Toggle2.
+    ''' hidden is True when the button shows Collapsed.
     ''' </summary>
     Public Event Toggled(ByVal sender As Object, ByVal hidden As Boolean)
 
     Private Sub OnToggleExtensions(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToggle.Click
-        If Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Toggle1 Then
-            Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Toggle2
+        If Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Expanded Then
+            Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Collapsed
         Else
-            Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Toggle1
+            Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Expanded
         End If
 
-        RaiseEvent Toggled(sender, Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Toggle2)
+        RaiseEvent Toggled(sender, Me.btnToggle.ButtonType = AeroWizardButton.ButtonTypes.Collapsed)
     End Sub
 
 #End Region
