@@ -82,8 +82,8 @@ Namespace Scanner
   Protected Overrides Function DeleteInternal() As Boolean
    Dim ps As New PStore.ProtectStore()
    ' Each resource has two entries, StringData and StringIndex, and both are removed.
-   ps.DeleteItem("{E161255A-37C3-11D2-BCAA-00C04FD929DB}", Resource & ":StringData")
-   ps.DeleteItem("{E161255A-37C3-11D2-BCAA-00C04FD929DB}", Resource & ":StringIndex")
+   ps.DeleteItem(Constants.InternetExplorerPStoreGuid, Resource & ":StringData")
+   ps.DeleteItem(Constants.InternetExplorerPStoreGuid, Resource & ":StringIndex")
    ' Counted once per resource, even though two entries are deleted.
    Statistics.RegistryEntriesRemoved += 1
   End Function
