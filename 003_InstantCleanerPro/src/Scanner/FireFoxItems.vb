@@ -26,7 +26,7 @@ Namespace Scanner
             ' If the cookie has the format "Cookie:Username@DomainName/"
             ' Then set the information as "DomainName".
             ' Otherwise set the information as the cookie string itself
-            If cookieString.StartsWith("Cookie:") Then
+            If cookieString.StartsWith(Constants.CookieStringPrefix) Then
                 Dim at As Integer = cookieString.IndexOf("@"c)
                 If at > 0 Then
                     Information = cookieString.Substring(at + 1, cookieString.Length - at - 2)
@@ -125,7 +125,7 @@ Namespace Scanner
             ' If the url has the format "Visited:Username@DomainName"
             ' Then set the information as "DomainName".
             ' Otherwise set the information as the url itself
-            If urlString.StartsWith("Visited:") Then
+            If urlString.StartsWith(Constants.UrlStringPrefix) Then
                 Dim at As Integer = urlString.IndexOf("@"c)
                 If at > 0 Then
                     Information = urlString.Substring(at + 1)
@@ -337,7 +337,7 @@ Namespace Scanner
         ''' </summary>
         Protected Overrides Function DeleteInternal() As Boolean
 
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\IntelliForms\Storage2", True)
+            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(Constants.InternetExplorerStorage2RegKey, True)
             If Not key Is Nothing Then
                 key.DeleteValue(Resource, False)
                 key.Close()
@@ -407,7 +407,7 @@ Namespace Scanner
             CategoryIcon = ItemCategoryIcon.Key
             m_strLocalPath = savedFormPath
 
-            Information = "Saved Form History"
+            Information = Constants.FireFoxSavedFormHistory
 
             Details = LocalFilePath
 
@@ -481,7 +481,7 @@ Namespace Scanner
             CategoryIcon = ItemCategoryIcon.Key
             m_strLocalPath = savedFormPath
 
-            Information = "Saved Form History"
+            Information = Constants.FireFoxSavedFormHistory
 
             Details = LocalFilePath
 
