@@ -16,9 +16,9 @@ Namespace Scanner
    MyBase.Information = IO.Path.GetPathRoot(drive)
    ' Chooses singular or plural wording. Zero gets the plural form.
    If itemCount = 1 Then
-    MyBase.Details = String.Format("{0}, {1}", itemCount & " item", FileSize.GetFileSize(itemSize))
+    MyBase.Details = String.Format("{0}, {1}", itemCount & Constants.RecycledItem, FileSize.GetFileSize(itemSize))
    Else
-    MyBase.Details = String.Format("{0}, {1}", itemCount & " items", FileSize.GetFileSize(itemSize))
+    MyBase.Details = String.Format("{0}, {1}", itemCount & Constants.RecycledItems, FileSize.GetFileSize(itemSize))
    End If
    MyBase.LogFound()
   End Sub
