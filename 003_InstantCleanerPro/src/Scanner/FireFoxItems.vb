@@ -248,7 +248,7 @@ Namespace Scanner
         Private m_strUsername As String
         Private m_strPassword As String
         Private m_strDescription As String
-        Private m_strTimeInserted As DateTime
+        Private m_dtTimeInserted As DateTime
 
 
         Public Sub New(ByVal url As String, ByVal resourceName As String, ByVal username As String, ByVal password As String, ByVal category As ItemCategory, Optional ByVal logIt As Boolean = True)
@@ -259,7 +259,7 @@ Namespace Scanner
             m_strResource = resourceName
             m_strUsername = username
             m_strPassword = password
-            m_strTimeInserted = TimeInserted
+            m_dtTimeInserted = TimeInserted
 
             Information = url
 
@@ -274,7 +274,7 @@ Namespace Scanner
             ' Passing False suppresses logging in the chained constructor, so LogFound runs once,
             ' after Details has been filled in.
             Me.New(url, resourceName, username, password, category, False)
-            m_strTimeInserted = TimeInserted
+            m_dtTimeInserted = TimeInserted
             m_strDescription = description
 
             Details = String.Format("{0} Username: {1} Password: {2}", description, username, _
@@ -286,7 +286,7 @@ Namespace Scanner
         Public Sub New(ByVal url As String, ByVal resourceName As String, ByVal username As String, _
                        ByVal password As String, ByVal timeInserted As DateTime, ByVal category As ItemCategory)
             Me.New(url, resourceName, username, password, category, False)
-            m_strTimeInserted = timeInserted
+            m_dtTimeInserted = timeInserted
 
             Details = String.Format("Username: {0} Password: {1}", _
                     username, password)
@@ -388,7 +388,7 @@ Namespace Scanner
         '''#<property name="TimeInserted" type="DateTime">Gets the time the password was inserted.</property>
         Public ReadOnly Property TimeInserted() As DateTime
             Get
-                Return m_strTimeInserted
+                Return m_dtTimeInserted
             End Get
         End Property
 

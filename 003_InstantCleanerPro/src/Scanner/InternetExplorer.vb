@@ -23,7 +23,7 @@ Namespace Scanner
    m_strResource = resourceName
    m_strUsername = username
    m_strPassword = password
-   m_strTimeInserted = timeInserted
+   m_dtTimeInserted = timeInserted
    MyBase.Information = m_strResource
    ' A null or empty password shows only the username. Otherwise the password appears in plain
    ' text in Details.
@@ -59,7 +59,7 @@ Namespace Scanner
 
   Public ReadOnly Property TimeInserted() As Date
    Get
-    Return m_strTimeInserted
+    Return m_dtTimeInserted
    End Get
   End Property
 
@@ -95,7 +95,7 @@ Namespace Scanner
   Private m_strResource As String
   Private m_strUsername As String
   Private m_strPassword As String
-  Private m_strTimeInserted As Date
+  Private m_dtTimeInserted As Date
 
 #End Region
  End Class
