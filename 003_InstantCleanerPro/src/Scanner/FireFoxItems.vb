@@ -259,7 +259,6 @@ Namespace Scanner
             m_strResource = resourceName
             m_strUsername = username
             m_strPassword = password
-            m_dtTimeInserted = TimeInserted
 
             Information = url
 
@@ -274,7 +273,6 @@ Namespace Scanner
             ' Passing False suppresses logging in the chained constructor, so LogFound runs once,
             ' after Details has been filled in.
             Me.New(url, resourceName, username, password, category, False)
-            m_dtTimeInserted = TimeInserted
             m_strDescription = description
 
             Details = String.Format("{0} Username: {1} Password: {2}", description, username, _
