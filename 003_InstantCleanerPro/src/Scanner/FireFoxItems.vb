@@ -218,9 +218,9 @@ Namespace Scanner
                 ' already gone.
                 Dim numRemoved As Integer = key.GetValueNames().Length
                 If numRemoved > 0 Then
-                    Dim str As String
-                    For Each str In key.GetValueNames()
-                        key.DeleteValue(str, False)
+                    Dim valueName As String
+                    For Each valueName In key.GetValueNames()
+                        key.DeleteValue(valueName, False)
                     Next
                 End If
 
