@@ -681,10 +681,10 @@ Namespace Scanner
             LogFound()
         End Sub
 
-        Private Shared Function Hex2Dec(ByVal content As String) As Integer
+        Private Shared Function Hex2Dec(ByVal hex As String) As Integer
             ' Every "-" is removed before parsing, so the sign is lost here and the caller must
             ' track it. "-1A" and "1A" both give 26.
-            Return Convert.ToInt32(content.Replace("-", ""), 16)
+            Return Convert.ToInt32(hex.Replace("-", ""), 16)
         End Function
 
         Private Shared Function Dec2Hex(ByVal number As Integer, ByVal isNeg As Boolean) As String
@@ -732,7 +732,7 @@ Namespace Scanner
 
             If IO.File.Exists(HistoryFilePath) Then
                 Dim reader As New StreamReader(HistoryFilePath)
-                Dim str As String = reader.ReadToEnd()
+                Dim content As String = reader.ReadToEnd()
                 reader.Close()
                 ' The id may carry a leading minus sign. It is stripped for parsing and put back
                 ' when the row marker is rebuilt, so "-1a" parses to 26 and is written back as
@@ -752,17 +752,17 @@ Namespace Scanner
                 ' Key search starts past the second ">" that follows the first "< <", so text in
                 ' that opening section is never taken for a value. If "< <" is absent, IndexOf
                 ' gives -1 and both searches start from the beginning of the text.
-                Dim headOffs As Integer = str.IndexOf("< <")
-                headOffs = str.IndexOf(">", headOffs + 1)
-                headOffs = str.IndexOf(">", headOffs + 1)
+                Dim headOffs As Integer = content.IndexOf("< <")
+                headOffs = content.IndexOf(">", headOffs + 1)
+                headOffs = content.IndexOf(">", headOffs + 1)
                 Dim key As String
                 For Each key In References
                     ' This condition also holds when "^key" does not occur at all, since both
                     ' searches then give -1. Only a key referenced more than once is held back.
-                    If key.Length > 0 AndAlso str.IndexOf("^" + key) = str.LastIndexOf("^" + key) Then
+                    If key.Length > 0 AndAlso content.IndexOf("^" + key) = content.LastIndexOf("^" + key) Then
                         ' duplicated keys or empty key are not deleted
                         For Each format In formats
-                            idx = str.IndexOf(String.Format(format, key), headOffs)
+                            idx = content.IndexOf(String.Format(format, key), headOffs)
                             If idx >= 0 Then
                                 Exit For
                             End If
@@ -770,7 +770,7 @@ Namespace Scanner
                         If idx >= 0 Then
                             ' Whitespace before "(" is taken into the removed span so no blank gap
                             ' is left behind.
-                            While Char.IsWhiteSpace(str.Chars(idx - 1))
+                            While Char.IsWhiteSpace(content.Chars(idx - 1))
                                 idx -= 1
                             End While
                             endIdx = idx
@@ -779,16 +779,16 @@ Namespace Scanner
                                 ' search moves on to the next ")". The span removed runs from the
                                 ' whitespace before "(" through the closing ")", e.g. all of "
                                 ' (A1=x\)y)". If no ")" follows, nothing is removed.
-                                endIdx = str.IndexOf(keyEndMark, endIdx + 1)
+                                endIdx = content.IndexOf(keyEndMark, endIdx + 1)
                                 If endIdx > 0 Then
-                                    If str.Chars(endIdx - 1) = "\"c Then
+                                    If content.Chars(endIdx - 1) = "\"c Then
                                         Continue Do
                                     End If
                                     endIdx += 1
                                     ' Removing text shifts every later offset, which is why each
                                     ' key is searched again in the updated string instead of using
                                     ' stored positions.
-                                    str = str.Remove(idx, endIdx - idx)
+                                    content = content.Remove(idx, endIdx - idx)
                                 End If
                                 Exit Do
                             Loop
@@ -802,24 +802,24 @@ Namespace Scanner
                 ' The row is searched from the start of the text, first as "[id(" and then as
                 ' "[id:". It is removed from its preceding whitespace through the first "]" after
                 ' the "[".
-                idx = str.IndexOf(String.Format(fmNeg, idString))
+                idx = content.IndexOf(String.Format(fmNeg, idString))
                 If idx < 0 Then
-                    idx = str.IndexOf(String.Format(fmNew, idString))
+                    idx = content.IndexOf(String.Format(fmNew, idString))
                 End If
                 If idx >= 0 Then
-                    While Char.IsWhiteSpace(str.Chars(idx - 1))
+                    While Char.IsWhiteSpace(content.Chars(idx - 1))
                         idx -= 1
                     End While
-                    endIdx = str.IndexOf(endMark, idx)
+                    endIdx = content.IndexOf(endMark, idx)
                     If endIdx >= 0 Then
                         endIdx += 1
-                        str = str.Remove(idx, endIdx - idx)
+                        content = content.Remove(idx, endIdx - idx)
                     End If
                 End If
                 ' The whole edited text replaces the file, and only when the file existed when
                 ' deletion started.
                 Dim writer As New StreamWriter(HistoryFilePath)
-                writer.Write(str)
+                writer.Write(content)
                 writer.Close()
 
                 Statistics.FilesRemoved += 1
