@@ -740,7 +740,6 @@ Namespace Scanner
                 Dim isNeg As Boolean = ID.StartsWith("-")
                 Dim idNumber As Integer = Hex2Dec(ID)
                 Dim fm As String = "[{0:X}("
-                Dim fmNeg As String = "[{0:X}("
                 Dim fmNew As String = "[{0:X}:"
                 Dim endMark As String = "]"
                 Dim formats As String() = {"({0}" + vbLf, "({0}=", "({0}" + vbCr, _
@@ -802,7 +801,7 @@ Namespace Scanner
                 ' The row is searched from the start of the text, first as "[id(" and then as
                 ' "[id:". It is removed from its preceding whitespace through the first "]" after
                 ' the "[".
-                idx = content.IndexOf(String.Format(fmNeg, idString))
+                idx = content.IndexOf(String.Format(fm, idString))
                 If idx < 0 Then
                     idx = content.IndexOf(String.Format(fmNew, idString))
                 End If
