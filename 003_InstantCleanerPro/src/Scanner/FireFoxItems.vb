@@ -1034,16 +1034,16 @@ Namespace Scanner
                 Dim descriptionNode As XmlNode = Nothing
                 Dim seqNode As XmlNode = Nothing
 
-                Dim descriptionNode2 As XmlNode
-                Dim seqNode2 As XmlNode
-                For Each descriptionNode2 In descriptionList
-                    Dim descriptionStr As String = descriptionNode2.Attributes("RDF:about").Value
+                Dim description As XmlNode
+                Dim li As XmlNode
+                For Each description In descriptionList
+                    Dim descriptionStr As String = description.Attributes("RDF:about").Value
                     If descriptionStr = DownloadedFilePath Then
-                        descriptionNode = descriptionNode2
-                        For Each seqNode2 In seqList
-                            Dim seqStr As String = seqNode2.Attributes("RDF:resource").Value
+                        descriptionNode = description
+                        For Each li In seqList
+                            Dim seqStr As String = li.Attributes("RDF:resource").Value
                             If descriptionStr = seqStr Then
-                                seqNode = seqNode2
+                                seqNode = li
                                 Exit For
                             End If
                         Next
