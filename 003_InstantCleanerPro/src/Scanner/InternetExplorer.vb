@@ -141,8 +141,7 @@ Namespace Scanner
     ' Throws if the class is not registered. The Catch below swallows any failure, and the counter
     ' is then not incremented.
     Dim t As Type = Type.GetTypeFromCLSID(id, True)
-    Dim oht As Object = Activator.CreateInstance(t)
-    history = CType(oht, NativeMethods.IUrlHistoryStg2)
+    history = CType(Activator.CreateInstance(t), NativeMethods.IUrlHistoryStg2)
 
     history.ClearHistory()
     ' The entire history counts as one removed file.
