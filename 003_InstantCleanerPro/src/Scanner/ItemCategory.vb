@@ -19,10 +19,10 @@ Namespace Scanner
          m_scanner = scanner
       End Sub
 
-      ''' <param name="flag">ShowInConsole, as the toolbar plug-ins note it.</param>
-      Public Sub New(ByVal text As String, ByVal name As String, ByVal scanner As ItemScanner, ByVal flag As Boolean)
+      ''' <param name="showInConsole">ShowInConsole, as the toolbar plug-ins note it.</param>
+      Public Sub New(ByVal text As String, ByVal name As String, ByVal scanner As ItemScanner, ByVal showInConsole As Boolean)
          Me.New(text, name, scanner)
-         m_bShowInConsole = flag
+         m_bShowInConsole = showInConsole
       End Sub
 
       Public ReadOnly Property Text() As String
