@@ -313,9 +313,9 @@ Friend Class AeroWizardScanPageConfimationDialog
     Private Sub OnYesClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnYes.Click
         If Me.cbDoNotAsk.Checked Then
             ' No writes nothing, so the stored value stays as it was.
-            Settings.WriteInteger("ShowConfirmationDialog", 2)
+            Settings.WriteInteger(Settings.ShowConfirmationDialog, Settings.DoNot)
         Else
-            Settings.WriteInteger("ShowConfirmationDialog", 1)
+            Settings.WriteInteger(Settings.ShowConfirmationDialog, Settings.Always)
         End If
         Me.Close()
     End Sub

@@ -97,7 +97,7 @@ Friend Class AeroWizardScanResultsPage
                 ' check if the confirmation message is enabled
                 If Not Wizard.IsAutomated Then
                     ' if set to 'always show' show confirmation dialog
-                    If Settings.ReadInteger("ShowConfirmationDialog") <> 2 Then
+                    If Settings.ReadInteger(Settings.ShowConfirmationDialog) <> Settings.DoNot Then
                         Dim conf As New AeroWizardScanPageConfimationDialog(Me.m_tConfirmPos)
                         conf.StartPosition = FormStartPosition.Manual
                         conf.ShowDialog()
