@@ -407,75 +407,75 @@ Friend Class AeroWizardScanResultsPage
         Dim catArray(m_oldDict.Keys.Count - 1) As CheckBox
         m_oldDict.Keys.CopyTo(catArray, 0)
         SortCategories(catArray)
-        For Each scan As CheckBox In catArray
-            Dim arrayItems As ArrayList = CType(m_oldDict(scan), ArrayList)
+        For Each cbOldSection As CheckBox In catArray
+            Dim arrayItems As ArrayList = CType(m_oldDict(cbOldSection), ArrayList)
             Dim arrayItemsNew As New ArrayList
-            Dim cb2 As New CheckBox
-            cb2.Name = scan.Name
-            cb2.Text = scan.Text
-            cb2.Checked = True
-            cb2.ForeColor = scan.ForeColor
-            cb2.Font = scan.Font
-            cb2.FlatStyle = scan.FlatStyle
-            cb2.Tag = scan.Tag
-            cb2.Location = offset
-            cb2.ClientSize = scan.ClientSize
-            toolTip.SetToolTip(cb2, m_strToolTip)
+            Dim cbSection As New CheckBox
+            cbSection.Name = cbOldSection.Name
+            cbSection.Text = cbOldSection.Text
+            cbSection.Checked = True
+            cbSection.ForeColor = cbOldSection.ForeColor
+            cbSection.Font = cbOldSection.Font
+            cbSection.FlatStyle = cbOldSection.FlatStyle
+            cbSection.Tag = cbOldSection.Tag
+            cbSection.Location = offset
+            cbSection.ClientSize = cbOldSection.ClientSize
+            toolTip.SetToolTip(cbSection, m_strToolTip)
             Dim menuContext As New ContextMenu()
             Dim mnuDetails As New MenuItem("&Details...", New EventHandler(AddressOf OnDetailsClicked))
             menuContext.MenuItems.Add(mnuDetails)
-            cb2.ContextMenu = menuContext
-            Me.m_dictMenuItems(mnuDetails) = cb2
-            cb2.TabIndex = index
+            cbSection.ContextMenu = menuContext
+            Me.m_dictMenuItems(mnuDetails) = cbSection
+            cbSection.TabIndex = index
             index += 1
-            AddHandler cb2.CheckedChanged, AddressOf OnMainItemCheckedUnchecked
+            AddHandler cbSection.CheckedChanged, AddressOf OnMainItemCheckedUnchecked
             ' Each row advances by its height plus 3 pixels.
-            l.Offset(0, upDown + cb2.Height)
+            l.Offset(0, upDown + cbSection.Height)
             Dim pb As New PictureBox
             pb.Size = New Size(72, 72)
-            pb.Image = CType(cb2.Tag, ScanSection).Logo
+            pb.Image = CType(cbSection.Tag, ScanSection).Logo
             Dim t As Point = New Point(offset.X + paddingRight - pb.ClientSize.Width, offset.Y)
             Dim p As Point = t
             pb.Location = p
-            pb.Tag = cb2
+            pb.Tag = cbSection
             Me.pnlItems.Controls.Add(pb)
             Dim totalAll As Integer = 0
             Dim totalSize As Long = 0
 
-            For Each cb3 As CheckBox In arrayItems
+            For Each cbOldCategory As CheckBox In arrayItems
                 Dim itemsCount As Integer = 0
                 Dim total As Long = 0
-                Me.GetItemInfoWithExcluded(CType(cb3.Tag, ItemCategory), itemsCount, total)
+                Me.GetItemInfoWithExcluded(CType(cbOldCategory.Tag, ItemCategory), itemsCount, total)
 
                 totalAll += itemsCount
                 totalSize += total
                 ' A child row appears only when its category holds items, counting excluded ones.
                 If itemsCount > 0 Then
-                    Dim cb4 As New CheckBox
-                    cb4.Name = cb3.Name
-                    cb4.Text = cb3.Text
-                    cb4.Checked = True
-                    cb4.ForeColor = cb3.ForeColor
-                    cb4.Font = cb3.Font
-                    cb4.Tag = cb3.Tag
-                    cb4.FlatStyle = cb3.FlatStyle
-                    cb4.Location = l
-                    cb4.ClientSize = cb2.ClientSize
-                    Me.toolTip.SetToolTip(cb4, m_strToolTip)
-                    Dim cm2 As New ContextMenu()
-                    Dim mn2 As New MenuItem("&Details...", New EventHandler(AddressOf OnDetailsClicked))
-                    cm2.MenuItems.Add(mn2)
-                    cb4.ContextMenu = cm2
-                    m_dictMenuItems(mn2) = cb4
-                    cb4.TabIndex = index
+                    Dim cbCategory As New CheckBox
+                    cbCategory.Name = cbOldCategory.Name
+                    cbCategory.Text = cbOldCategory.Text
+                    cbCategory.Checked = True
+                    cbCategory.ForeColor = cbOldCategory.ForeColor
+                    cbCategory.Font = cbOldCategory.Font
+                    cbCategory.Tag = cbOldCategory.Tag
+                    cbCategory.FlatStyle = cbOldCategory.FlatStyle
+                    cbCategory.Location = l
+                    cbCategory.ClientSize = cbSection.ClientSize
+                    Me.toolTip.SetToolTip(cbCategory, m_strToolTip)
+                    Dim categoryMenu As New ContextMenu()
+                    Dim mnuCategoryDetails As New MenuItem("&Details...", New EventHandler(AddressOf OnDetailsClicked))
+                    categoryMenu.MenuItems.Add(mnuCategoryDetails)
+                    cbCategory.ContextMenu = categoryMenu
+                    m_dictMenuItems(mnuCategoryDetails) = cbCategory
+                    cbCategory.TabIndex = index
                     index += 1
-                    pnlItems.Controls.Add(cb4)
-                    Me.m_dictControls.Add(cb4, cb2)
-                    arrayItemsNew.Add(cb4)
-                    AddHandler cb4.CheckedChanged, AddressOf OnItemCheckedUnchecked
-                    Me.AddLabelItem(cb4, itemsCount, False, True)
-                    Me.AddLabelItem(cb4, total, False, False)
-                    l.Offset(0, upDown + cb4.Height)
+                    pnlItems.Controls.Add(cbCategory)
+                    Me.m_dictControls.Add(cbCategory, cbSection)
+                    arrayItemsNew.Add(cbCategory)
+                    AddHandler cbCategory.CheckedChanged, AddressOf OnItemCheckedUnchecked
+                    Me.AddLabelItem(cbCategory, itemsCount, False, True)
+                    Me.AddLabelItem(cbCategory, total, False, False)
+                    l.Offset(0, upDown + cbCategory.Height)
                 End If
             Next
             ' A category with few rows is still made as tall as its 72-pixel logo, so logos never
@@ -487,31 +487,31 @@ Friend Class AeroWizardScanResultsPage
             ' m_dict and off the panel, so recounting and the Next check skip it.
             If totalAll = 0 Then
                 Dim lbl As New Label
-                lbl.Text = cb2.Text
-                lbl.ForeColor = cb2.ForeColor
+                lbl.Text = cbSection.Text
+                lbl.ForeColor = cbSection.ForeColor
                 lbl.FlatStyle = System.Windows.Forms.FlatStyle.System
-                lbl.Location = cb2.Location
-                lbl.ClientSize = cb2.ClientSize
+                lbl.Location = cbSection.Location
+                lbl.ClientSize = cbSection.ClientSize
                 pnlItems.Controls.Add(lbl)
                 Dim lblNone As New Label
                 lblNone.Text = "No items found"
                 lblNone.ForeColor = Drawing.Color.DarkGray
                 lblNone.FlatStyle = System.Windows.Forms.FlatStyle.System
                 lblNone.Location = New Point(lbl.Location.X + indent, lbl.Location.Y + lbl.ClientSize.Height + upDown)
-                lblNone.ClientSize = cb2.ClientSize
+                lblNone.ClientSize = cbSection.ClientSize
                 pnlItems.Controls.Add(lblNone)
                 pb.ContextMenu = Nothing
-                toolTip.SetToolTip(cb2, Nothing)
+                toolTip.SetToolTip(cbSection, Nothing)
             Else
                 toolTip.SetToolTip(pb, m_strToolTip2)
                 pb.Cursor = Cursors.Hand
                 AddHandler pb.MouseUp, AddressOf OnCategoryIconMouseUp
-                m_dict.Add(cb2, arrayItemsNew)
-                pnlItems.Controls.Add(cb2)
-                pb.ContextMenu = cb2.ContextMenu
-                toolTip.SetToolTip(cb2, m_strToolTip)
-                Me.AddLabelItem(cb2, totalAll, True, True)
-                Me.AddLabelItem(cb2, totalSize, True, False)
+                m_dict.Add(cbSection, arrayItemsNew)
+                pnlItems.Controls.Add(cbSection)
+                pb.ContextMenu = cbSection.ContextMenu
+                toolTip.SetToolTip(cbSection, m_strToolTip)
+                Me.AddLabelItem(cbSection, totalAll, True, True)
+                Me.AddLabelItem(cbSection, totalSize, True, False)
             End If
             ' Categories are separated by an extra 6 pixels, and the next one starts back at the
             ' unindented column.
