@@ -47,8 +47,7 @@ Partial Friend Class AeroWizardScanProgressPage
         ' Items are added on the worker thread. Invoke marshals the update to the UI thread and
         ' blocks the worker until the label has changed.
         If Me.InvokeRequired Then
-            Dim [delegate] As New OnListItemAddedDelegate(AddressOf OnListItemAdded)
-            Me.Invoke([delegate], New Object() {item})
+            Me.Invoke(New OnListItemAddedDelegate(AddressOf OnListItemAdded), New Object() {item})
         Else
             m_cFoundItems += 1
             ' A count of 1 gives "1 item found...", and a count of 3 gives "3 items found...".

@@ -434,8 +434,7 @@ Friend Class AeroWizardScanResultsPage
             Dim pb As New PictureBox
             pb.Size = New Size(72, 72)
             pb.Image = CType(cbSection.Tag, ScanSection).Logo
-            Dim t As Point = New Point(offset.X + paddingRight - pb.ClientSize.Width, offset.Y)
-            Dim p As Point = t
+            Dim p As Point = New Point(offset.X + paddingRight - pb.ClientSize.Width, offset.Y)
             pb.Location = p
             pb.Tag = cbSection
             Me.pnlItems.Controls.Add(pb)
