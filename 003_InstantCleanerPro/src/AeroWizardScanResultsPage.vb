@@ -253,8 +253,6 @@ Friend Class AeroWizardScanResultsPage
         Me.GetItemCount(cb, nChecked, nAllItemsCount)
         Dim itemsCount As Integer = 0
         Dim total As Long = 0
-        Dim itemsCountInvisible As Integer = 0
-        Dim totalInvisible As Long = 0
         For Each child As CheckBox In CType(m_dict(cb), ArrayList)
             Dim nAllNonExcludedCount As Integer = 0
             Dim nAllExcludedCount As Integer = 0
@@ -278,8 +276,6 @@ Friend Class AeroWizardScanResultsPage
             End If
             Me.GetItemInfo(CType(child.Tag, ItemCategory), nAllNonExcludedCount, nAllItemsSize)
             CType(m_dictLabelsSize(child), Label).Text = FileSize.GetFileSize(nAllItemsSize)
-            itemsCountInvisible += nAllNonExcludedCount
-            totalInvisible += nAllItemsSize
             If child.Checked Then
                 Me.GetItemInfo(CType(child.Tag, ItemCategory), itemsCount, total)
             End If
@@ -530,13 +526,11 @@ Friend Class AeroWizardScanResultsPage
         For Each cb As CheckBox In categories
             Dim arr As ArrayList = CType(Me.m_oldDict(cb), ArrayList)
             Dim cnt As Integer = 0
-            Dim tot As Long = 0
             For Each child As CheckBox In arr
                 Dim itemsCount As Integer = 0
                 Dim total As Long = 0
                 Me.GetItemInfoWithExcluded(CType(child.Tag, ItemCategory), itemsCount, total)
                 cnt += itemsCount
-                tot += total
             Next
             items(cb) = cnt
         Next
