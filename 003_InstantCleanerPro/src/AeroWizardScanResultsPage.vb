@@ -255,16 +255,16 @@ Friend Class AeroWizardScanResultsPage
         Dim total As Long = 0
         For Each child As CheckBox In CType(m_dict(cb), ArrayList)
             Dim nAllNonExcludedCount As Integer = 0
-            Dim nAllExcludedCount As Integer = 0
+            Dim nAllWithExcludedCount As Integer = 0
             Dim nAllItemsSize As Long = 0
             ' The first output gets the non-excluded items of the child's category and the second
             ' gets all of its items, excluded or not.
-            Me.GetNonExcludedItemCount(CType(child.Tag, ItemCategory), nAllNonExcludedCount, nAllExcludedCount)
+            Me.GetNonExcludedItemCount(CType(child.Tag, ItemCategory), nAllNonExcludedCount, nAllWithExcludedCount)
             ' No kept items means unchecked, all kept means checked, and a partial selection shows
             ' as indeterminate.
             If nAllNonExcludedCount = 0 Then
                 child.Checked = False
-            ElseIf nAllNonExcludedCount = nAllExcludedCount Then
+            ElseIf nAllNonExcludedCount = nAllWithExcludedCount Then
                 child.Checked = True
             Else
                 child.CheckState = CheckState.Indeterminate
@@ -522,7 +522,7 @@ Friend Class AeroWizardScanResultsPage
     ''' text without the '&amp;' mnemonic marker.
     ''' </summary>
     Private Sub SortCategories(ByVal categories() As CheckBox)
-        Dim items As New Hashtable(categories.Length)
+        Dim itemCounts As New Hashtable(categories.Length)
         For Each cb As CheckBox In categories
             Dim arr As ArrayList = CType(Me.m_oldDict(cb), ArrayList)
             Dim cnt As Integer = 0
@@ -532,13 +532,13 @@ Friend Class AeroWizardScanResultsPage
                 Me.GetItemInfoWithExcluded(CType(child.Tag, ItemCategory), itemsCount, total)
                 cnt += itemsCount
             Next
-            items(cb) = cnt
+            itemCounts(cb) = cnt
         Next
         Try
             For i As Integer = 0 To categories.Length - 2
                 For j As Integer = i + 1 To categories.Length - 1
-                    Dim ii As Integer = CType(items(categories(i)), Integer)
-                    Dim jj As Integer = CType(items(categories(j)), Integer)
+                    Dim ii As Integer = CType(itemCounts(categories(i)), Integer)
+                    Dim jj As Integer = CType(itemCounts(categories(j)), Integer)
                     If ii < jj Then
                         Dim temp As CheckBox = categories(i)
                         categories(i) = categories(j)
@@ -638,9 +638,9 @@ Friend Class AeroWizardScanResultsPage
                     Dim cat(arr.Count - 1) As ItemCategory
                     Dim lbl(arr.Count - 1) As String
                     For i As Integer = 0 To arr.Count - 1
-                        Dim item As CheckBox = CType(arr(i), CheckBox)
-                        cat(i) = CType(item.Tag, ItemCategory)
-                        lbl(i) = item.Text.Replace("&", "")
+                        Dim child As CheckBox = CType(arr(i), CheckBox)
+                        cat(i) = CType(child.Tag, ItemCategory)
+                        lbl(i) = child.Text.Replace("&", "")
                     Next
                     Wizard.Page = New AeroWizardDetailsPage(m_list, cb.Text, lbl, cat)
                 End If
