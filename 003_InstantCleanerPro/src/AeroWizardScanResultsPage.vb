@@ -330,7 +330,7 @@ Friend Class AeroWizardScanResultsPage
     ''' </summary>
     Private Sub AddLabelItem(ByVal cb As CheckBox, ByVal data As Object, ByVal isMainItem As Boolean, ByVal isItemCount As Boolean)
 
-        Dim l As System.Drawing.Point = cb.Location
+        Dim labelLocation As System.Drawing.Point = cb.Location
 
         ' determine size of one panel (either item count or size)
         Dim panelWidth As Integer = 100
@@ -340,7 +340,7 @@ Friend Class AeroWizardScanResultsPage
         Dim panels As Integer = CType(IIf(isItemCount, 2, 1), Integer)
 
         ' move to columns (from the right side)
-        l.X = Me.ClientSize.Width - (panels * panelWidth) - 16
+        labelLocation.X = Me.ClientSize.Width - (panels * panelWidth) - 16
 
         Dim lblValue As New Label
         If isItemCount Then
@@ -366,7 +366,7 @@ Friend Class AeroWizardScanResultsPage
         ' The right anchor keeps the columns aligned when the page is resized.
         lblValue.Anchor = AnchorStyles.Top Or AnchorStyles.Right
         lblValue.ClientSize = New System.Drawing.Size(panelWidth, cb.Height)
-        lblValue.Location = l
+        lblValue.Location = labelLocation
         Me.pnlItems.Controls.Add(lblValue)
     End Sub
     Private Sub PopulateItems()
@@ -394,12 +394,12 @@ Friend Class AeroWizardScanResultsPage
         ' The logo sits left of the main checkbox: its X is 88 - 8 - 72 = 8, and child rows start
         ' 16 to the right at 104.
         Dim offset As Point = New Point(88, 2)
-        Dim l As Point = offset
+        Dim rowLocation As Point = offset
         Dim indent As Integer = 16
         Dim upDown As Integer = 3
         Dim paddingRight As Integer = -8
         Dim index As Integer = 0
-        l.Offset(indent, 0)
+        rowLocation.Offset(indent, 0)
         Dim catArray(m_oldDict.Keys.Count - 1) As CheckBox
         m_oldDict.Keys.CopyTo(catArray, 0)
         SortCategories(catArray)
@@ -426,12 +426,12 @@ Friend Class AeroWizardScanResultsPage
             index += 1
             AddHandler cbSection.CheckedChanged, AddressOf OnMainItemCheckedUnchecked
             ' Each row advances by its height plus 3 pixels.
-            l.Offset(0, upDown + cbSection.Height)
+            rowLocation.Offset(0, upDown + cbSection.Height)
             Dim pb As New PictureBox
             pb.Size = New Size(72, 72)
             pb.Image = CType(cbSection.Tag, ScanSection).Logo
-            Dim p As Point = New Point(offset.X + paddingRight - pb.ClientSize.Width, offset.Y)
-            pb.Location = p
+            Dim logoLocation As Point = New Point(offset.X + paddingRight - pb.ClientSize.Width, offset.Y)
+            pb.Location = logoLocation
             pb.Tag = cbSection
             Me.pnlItems.Controls.Add(pb)
             Dim totalAll As Integer = 0
@@ -454,7 +454,7 @@ Friend Class AeroWizardScanResultsPage
                     cbCategory.Font = cbOldCategory.Font
                     cbCategory.Tag = cbOldCategory.Tag
                     cbCategory.FlatStyle = cbOldCategory.FlatStyle
-                    cbCategory.Location = l
+                    cbCategory.Location = rowLocation
                     cbCategory.ClientSize = cbSection.ClientSize
                     Me.toolTip.SetToolTip(cbCategory, m_strToolTip)
                     Dim categoryMenu As New ContextMenu()
@@ -470,13 +470,13 @@ Friend Class AeroWizardScanResultsPage
                     AddHandler cbCategory.CheckedChanged, AddressOf OnItemCheckedUnchecked
                     Me.AddLabelItem(cbCategory, itemsCount, False, True)
                     Me.AddLabelItem(cbCategory, total, False, False)
-                    l.Offset(0, upDown + cbCategory.Height)
+                    rowLocation.Offset(0, upDown + cbCategory.Height)
                 End If
             Next
             ' A category with few rows is still made as tall as its 72-pixel logo, so logos never
             ' overlap.
-            If l.Y < p.Y + pb.Height Then
-                l.Y = p.Y + pb.Height
+            If rowLocation.Y < logoLocation.Y + pb.Height Then
+                rowLocation.Y = logoLocation.Y + pb.Height
             End If
             ' A category without items is shown as plain labels, and its checkbox is kept out of
             ' m_dict and off the panel, so recounting and the Next check skip it.
@@ -510,8 +510,8 @@ Friend Class AeroWizardScanResultsPage
             End If
             ' Categories are separated by an extra 6 pixels, and the next one starts back at the
             ' unindented column.
-            l.Offset(0, 2 * upDown)
-            offset = l
+            rowLocation.Offset(0, 2 * upDown)
+            offset = rowLocation
             offset.Offset(-indent, 0)
         Next
     End Sub
