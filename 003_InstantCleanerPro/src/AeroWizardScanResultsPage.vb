@@ -34,7 +34,7 @@ Friend Class AeroWizardScanResultsPage
     Private m_strFormatCount As String = "{0} items"
     Private m_bSuspend As Boolean = False
     Private m_strToolTip As String = "Right-click for details..."
-    Private m_strToolTip2 As String = "Click for details..."
+    Private m_strIconToolTip As String = "Click for details..."
     Private m_tConfirmResult As DialogResult = DialogResult.Yes
     Private m_tConfirmPos As Point
 
@@ -498,7 +498,7 @@ Friend Class AeroWizardScanResultsPage
                 pb.ContextMenu = Nothing
                 toolTip.SetToolTip(cbSection, Nothing)
             Else
-                toolTip.SetToolTip(pb, m_strToolTip2)
+                toolTip.SetToolTip(pb, m_strIconToolTip)
                 pb.Cursor = Cursors.Hand
                 AddHandler pb.MouseUp, AddressOf OnCategoryIconMouseUp
                 m_dict.Add(cbSection, arrayItemsNew)
