@@ -257,19 +257,19 @@ Friend Class AeroWizardScanPageHelperDialog
     Private m_list As New ArrayList
 
     Public Sub PopulateItems(ByVal al As ArrayList)
-        Dim la, c As CheckBox
-        Dim nTopOffset As Integer = 19
+        Dim source, c As CheckBox
+        Dim nItemHeight As Integer = 19
         Dim nItemOffset As Integer = 3
         Dim nMargin As Integer = 12
         Dim p As New Point(nMargin, nMargin)
-        For Each la In al
+        For Each source In al
             c = New CheckBox
-            c.Text = la.Text
-            c.Font = la.Font
-            c.Checked = la.Checked
-            c.Tag = la
-            c.FlatStyle = la.FlatStyle
-            c.Size = New Size(Width - p.X, nTopOffset)
+            c.Text = source.Text
+            c.Font = source.Font
+            c.Checked = source.Checked
+            c.Tag = source
+            c.FlatStyle = source.FlatStyle
+            c.Size = New Size(Width - p.X, nItemHeight)
             c.Location = p
             p.Offset(0, c.Height + nItemOffset)
             c.Visible = True
