@@ -147,8 +147,8 @@ Partial Friend Class AeroWizardScanProgressPage
                         ' The history item is added only if the COM class can be created and cast.
                         ' Any failure is swallowed, and the category still counts as done.
                         Try
-                            Dim iid As New Guid("3C374A40-BAE4-11CF-BF7D-00AA006946EE")
-                            Dim comType As Type = Type.GetTypeFromCLSID(iid, True)
+                            Dim clsid As New Guid("3C374A40-BAE4-11CF-BF7D-00AA006946EE")
+                            Dim comType As Type = Type.GetTypeFromCLSID(clsid, True)
                             Dim obj As Object = Activator.CreateInstance(comType)
                             Dim pUrlStg As NativeMethods.IUrlHistoryStg2 = CType(obj, NativeMethods.IUrlHistoryStg2)
 
