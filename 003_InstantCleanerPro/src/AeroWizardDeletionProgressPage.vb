@@ -119,7 +119,7 @@ Friend Class AeroWizardDeletionProgressPage
                     ' The counter is reset per item: during Delete, direct calls to
                     ' UpdateProgressText add to it, so only the remainder is reported afterwards.
                     m_cDeletedMeanwhile = 0
-                    Dim currentFiles As Long = Statistics.FilesRemoved + Statistics.RegistryEntriesRemoved
+                    Dim removedBefore As Long = Statistics.FilesRemoved + Statistics.RegistryEntriesRemoved
                     Try
                         item.Delete()
                     Catch ex As Exception
@@ -127,11 +127,11 @@ Friend Class AeroWizardDeletionProgressPage
                         ' next item.
                         m_bResult = False
                     End Try
-                    Dim newFiles As Long = Statistics.FilesRemoved + Statistics.RegistryEntriesRemoved
+                    Dim removedAfter As Long = Statistics.FilesRemoved + Statistics.RegistryEntriesRemoved
 
                     ' Deleting an item may count five removals while three were already reported
                     ' live: 5 - 0 - 3 adds 2, so nothing is counted twice.
-                    UpdateProgressText(newFiles - currentFiles - m_cDeletedMeanwhile)
+                    UpdateProgressText(removedAfter - removedBefore - m_cDeletedMeanwhile)
                 End If
 
                 ' The bar also advances for excluded items, so it ends at Maximum, which is the
