@@ -33,12 +33,12 @@ Friend Class AeroWizardScanExclusionsControl
 
         Dim etCategory As Scanner.ExclusionType
         Dim eiCurrent As Scanner.ExclusionInfo
-        Dim lviNew As ListViewItem
+        Dim lviCurrent As ListViewItem
 
         ' Add the exclusions
         For Each eiCurrent In Scanner.ExclusionInfo.GetExclusionInformation
 
-            lviNew = New ListViewItem
+            lviCurrent = New ListViewItem
             etCategory = eiCurrent.Category
 
             ' Set the category
@@ -63,19 +63,19 @@ Friend Class AeroWizardScanExclusionsControl
             End Select
             ' Strip the mnemonic ampersand, so "&File or folder" shows as "File or folder".
             strCategory = strCategory.Replace("&", "")
-            lviNew.Text = strCategory
+            lviCurrent.Text = strCategory
 
             ' Set the condition
-            lviNew.SubItems.Add(cmbCondition.Items(eiCurrent.Condition))
+            lviCurrent.SubItems.Add(cmbCondition.Items(eiCurrent.Condition))
 
             ' Set the condition value
-            lviNew.SubItems.Add(eiCurrent.ConditionValue)
+            lviCurrent.SubItems.Add(eiCurrent.ConditionValue)
 
             ' Set the category
-            lviNew.Tag = etCategory
+            lviCurrent.Tag = etCategory
 
             ' Add it to the listview
-            lvExclusions.Items.Add(lviNew)
+            lvExclusions.Items.Add(lviCurrent)
 
         Next
 
