@@ -203,9 +203,9 @@ Namespace Shredding
   Private Shared Function OpenQueueKey() As Microsoft.Win32.RegistryKey
    Dim k As Microsoft.Win32.RegistryKey = Nothing
    Try
-    k = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\InstantCleaner Pro\Queue", True)
+    k = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Constants.QueueRegKey, True)
     If k Is Nothing Then
-     k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\InstantCleaner Pro\Queue")
+     k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Constants.QueueRegKey)
     End If
    Catch
    End Try
