@@ -305,9 +305,9 @@ Namespace Shredding
 
       el = 0
       Do While el < Length
-       ' Relies on Check returning a positive count no larger than the 65536-byte buffer.
+       ' Relies on NextWriteSize returning a positive count no larger than the 65536-byte buffer.
        ' Otherwise Write throws, or the loop never ends.
-       bytesWritten = ShredderConst.Check(Length - el)
+       bytesWritten = ShredderConst.NextWriteSize(Length - el)
 
        FileHandle.Write(cleanBuffer(i), 0, bytesWritten)
        el += bytesWritten
@@ -350,7 +350,7 @@ Namespace Shredding
      Dim bytesWritten As Integer
 
      Do While el < Length
-      bytesWritten = ShredderConst.Check(Length - el)
+      bytesWritten = ShredderConst.NextWriteSize(Length - el)
 
       FileHandle.Write(cleanBuffer, 0, bytesWritten)
       el += bytesWritten
@@ -491,7 +491,7 @@ Namespace Shredding
 
       el = 0
       Do While el < Length
-       bytesWritten = ShredderConst.Check(Length - el)
+       bytesWritten = ShredderConst.NextWriteSize(Length - el)
 
        FileHandle.Write(cleanBuffer(i), 0, bytesWritten)
        el += bytesWritten
@@ -739,7 +739,7 @@ Namespace Shredding
 
       bPlace = 0
       Do While bPlace < Length
-       amount = ShredderConst.Check(Length - bPlace)
+       amount = ShredderConst.NextWriteSize(Length - bPlace)
        FileHandle.Write(cleanBuffer(bufPass), 0, amount)
        bPlace += amount
 

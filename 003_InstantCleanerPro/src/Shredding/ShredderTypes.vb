@@ -15,7 +15,7 @@ Namespace Shredding
   ''' <summary>
   ''' Size of the next write: what remains, at most one 65536-byte pass buffer.
   ''' </summary>
-  Public Shared Function Check(ByVal remaining As Long) As Integer
+  Public Shared Function NextWriteSize(ByVal remaining As Long) As Integer
    Return CInt(Math.Min(remaining, 65536))
   End Function
  End Class
