@@ -75,7 +75,7 @@ Namespace Shredding
    Try
     If System.IO.File.Exists(FileName) Then
      Dim handle As IntPtr
-     Dim l As Long
+     Dim fileLength As Long
      Dim fileOK As Boolean = False
 
      handle = NativeMethods.CreateFile(FileName, &H40000000, 3, IntPtr.Zero, 3, &H80000000, IntPtr.Zero)
@@ -86,20 +86,20 @@ Namespace Shredding
 
      ' The stream owns the handle, so closing the stream also releases the native handle.
      fileStr = New System.IO.FileStream(handle, System.IO.FileAccess.Write, True)
-     l = fileStr.Length()
+     fileLength = fileStr.Length()
 
      ' Empty files skip the overwrite but are still renamed and deleted.
-     If l > 0 Then
+     If fileLength > 0 Then
       'Shred contents
       Select Case ShredderKind
        Case ShredderType.Normal
-        fileOK = NormalShredder.SecureOverwrite(fileStr, l)
+        fileOK = NormalShredder.SecureOverwrite(fileStr, fileLength)
        Case ShredderType.DoD5520
-        fileOK = DoD5520Shredder.SecureOverwrite(fileStr, l)
+        fileOK = DoD5520Shredder.SecureOverwrite(fileStr, fileLength)
        Case ShredderType.NSA
-        fileOK = NSAShredder.SecureOverwrite(fileStr, l)
+        fileOK = NSAShredder.SecureOverwrite(fileStr, fileLength)
        Case ShredderType.Gutmann
-        fileOK = GutmannShredder.SecureOverwrite(fileStr, l)
+        fileOK = GutmannShredder.SecureOverwrite(fileStr, fileLength)
       End Select
 
       ' On a failed overwrite, the file is queued under its original name and left unrenamed.
@@ -295,7 +295,7 @@ Namespace Shredding
      If fnum > 0 Then FileHandle.Seek(-Length, IO.SeekOrigin.Current)
 
      Dim i As Integer
-     Dim el As Long
+     Dim offset As Long
      Dim bytesWritten As Integer
      Dim arrLen As Integer = cleanBuffer.Length
 
@@ -303,19 +303,19 @@ Namespace Shredding
       ' Rewinding by Length makes each pass cover the same bytes the first pass wrote.
       If i > 0 Then FileHandle.Seek(-Length, IO.SeekOrigin.Current)
 
-      el = 0
-      Do While el < Length
+      offset = 0
+      Do While offset < Length
        ' Relies on NextWriteSize returning a positive count no larger than the 65536-byte buffer.
        ' Otherwise Write throws, or the loop never ends.
-       bytesWritten = ShredderConst.NextWriteSize(Length - el)
+       bytesWritten = ShredderConst.NextWriteSize(Length - offset)
 
        FileHandle.Write(cleanBuffer(i), 0, bytesWritten)
-       el += bytesWritten
+       offset += bytesWritten
 
-       ' Progress is reported only when el lands on a 64 KiB multiple. For Length 100000, it
+       ' Progress is reported only when offset lands on a 64 KiB multiple. For Length 100000, it
        ' reports at 65536 only.
-       If el Mod 65536 = 0 Then
-        AeroWizardDeletionProgressPage.UpdateProgressTextEx(i + 1, arrLen, el, Length)
+       If offset Mod 65536 = 0 Then
+        AeroWizardDeletionProgressPage.UpdateProgressTextEx(i + 1, arrLen, offset, Length)
        End If
       Loop
      Next i
@@ -346,17 +346,17 @@ Namespace Shredding
     For fnum = 0 To 0
      If fnum > 0 Then FileHandle.Seek(-Length, IO.SeekOrigin.Current)
 
-     Dim el As Long = 0
+     Dim offset As Long = 0
      Dim bytesWritten As Integer
 
-     Do While el < Length
-      bytesWritten = ShredderConst.NextWriteSize(Length - el)
+     Do While offset < Length
+      bytesWritten = ShredderConst.NextWriteSize(Length - offset)
 
       FileHandle.Write(cleanBuffer, 0, bytesWritten)
-      el += bytesWritten
+      offset += bytesWritten
 
-      If el Mod 65536 = 0 Then
-       AeroWizardDeletionProgressPage.UpdateProgressTextEx(1, 1, el, Length)
+      If offset Mod 65536 = 0 Then
+       AeroWizardDeletionProgressPage.UpdateProgressTextEx(1, 1, offset, Length)
       End If
      Loop
     Next fnum
@@ -482,22 +482,22 @@ Namespace Shredding
      If fnum > 0 Then FileHandle.Seek(-Length, IO.SeekOrigin.Current)
 
      Dim i As Integer
-     Dim el As Long
+     Dim offset As Long
      Dim bytesWritten As Integer
      Dim arrLen As Integer = cleanBuffer.Length
 
      For i = 0 To arrLen - 1
       If i > 0 Then FileHandle.Seek(-Length, IO.SeekOrigin.Current)
 
-      el = 0
-      Do While el < Length
-       bytesWritten = ShredderConst.NextWriteSize(Length - el)
+      offset = 0
+      Do While offset < Length
+       bytesWritten = ShredderConst.NextWriteSize(Length - offset)
 
        FileHandle.Write(cleanBuffer(i), 0, bytesWritten)
-       el += bytesWritten
+       offset += bytesWritten
 
-       If el Mod 65536 = 0 Then
-        AeroWizardDeletionProgressPage.UpdateProgressTextEx(i + 1, arrLen, el, Length)
+       If offset Mod 65536 = 0 Then
+        AeroWizardDeletionProgressPage.UpdateProgressTextEx(i + 1, arrLen, offset, Length)
        End If
       Loop
 
@@ -522,9 +522,9 @@ Namespace Shredding
    Dim SectorsPerCluster As Integer
    Dim BytesPerSector As Integer
 
-   Dim DiskSizeLower As Long
+   Dim FreeBytesAvailable As Long
    Dim WriteSize As Long
-   Dim DiskSizeHigh As Long
+   Dim TotalBytes As Long
 
    Dim BytesLeft As Long
    Dim TotalClustersLeft As Integer
@@ -538,7 +538,7 @@ Namespace Shredding
    Dim hFile As IntPtr
    Dim hFile1 As IntPtr
 
-   Dim TotalFilesDeleted As Long = 0
+   Dim TotalBytesWritten As Long = 0
 
    Dim dwBytesReturned As Integer
 
@@ -563,13 +563,13 @@ Namespace Shredding
    Try
     ' Different first and last figures are treated as a per-user quota and rejected. The fallback
     ' sets both figures equal, for example 8 × 512 × 1000 = 4,096,000 bytes.
-    NativeMethods.GetDiskFreeSpaceEx(Drive, DiskSizeLower, DiskSizeHigh, BytesLeft)
+    NativeMethods.GetDiskFreeSpaceEx(Drive, FreeBytesAvailable, TotalBytes, BytesLeft)
    Catch
-    DiskSizeLower = SectorsPerCluster * TotalClustersLeft * BytesPerSector
-    BytesLeft = DiskSizeLower
+    FreeBytesAvailable = SectorsPerCluster * TotalClustersLeft * BytesPerSector
+    BytesLeft = FreeBytesAvailable
    End Try
 
-   If DiskSizeLower <> BytesLeft Then
+   If FreeBytesAvailable <> BytesLeft Then
     Throw New InvalidOperationException("Your disk quota prevents your from wiping free space on drive " & Drive & ".")
    End If
 
@@ -595,21 +595,21 @@ Namespace Shredding
 
    fileStr = New System.IO.FileStream(hFile, IO.FileAccess.ReadWrite)
 
-   Dim byteBuf As Short = 0
+   Dim compressionFormat As Short = 0
 
-   NativeMethods.DeviceIoControl(hFile, 639040, byteBuf, System.Runtime.InteropServices.Marshal.SizeOf(byteBuf), IntPtr.Zero, 0, dwBytesReturned, IntPtr.Zero)
+   NativeMethods.DeviceIoControl(hFile, 639040, compressionFormat, System.Runtime.InteropServices.Marshal.SizeOf(compressionFormat), IntPtr.Zero, 0, dwBytesReturned, IntPtr.Zero)
 
    ' Starts with 128-cluster chunks, for example 8 × 512 × 128 = 524,288 bytes. Each failure
    ' shrinks the chunk by one cluster, and the loop ends once it is one cluster or less.
    WriteSize = SectorsPerCluster * BytesPerSector * 128
-   Dim currentPass = Settings.ShredderMethodType
+   Dim shredderKind = Settings.ShredderMethodType
    bSuccess = False
 
    dwStartTicks = DateTime.Now.Ticks
 
    While WriteSize > SectorsPerCluster * BytesPerSector
 
-    Select Case currentPass
+    Select Case shredderKind
      Case ShredderType.Normal
       bSuccess = NormalShredder.SecureOverwrite(fileStr, WriteSize)
      Case ShredderType.DoD5520
@@ -623,16 +623,16 @@ Namespace Shredding
     dwLastTicks = DateTime.Now.Ticks()
 
     If bSuccess Then
-     TotalFilesDeleted += WriteSize
+     TotalBytesWritten += WriteSize
      ' Percent is measured against BytesLeft, rounded to 2 decimals, capped at 100, and reported
      ' only when it changes.
-     newPercent = Math.Round(CType((TotalFilesDeleted * 100) / BytesLeft, Double), 2)
+     newPercent = Math.Round(CType((TotalBytesWritten * 100) / BytesLeft, Double), 2)
      If newPercent > 100 Then
       newPercent = 100
      End If
 
      If newPercent <> oldPercent Then
-      AeroWizardWipingFreeSpaceProgressPage.UpdateProgressTextEx(newPercent, TotalFilesDeleted, BytesLeft, dwLastTicks - dwStartTicks)
+      AeroWizardWipingFreeSpaceProgressPage.UpdateProgressTextEx(newPercent, TotalBytesWritten, BytesLeft, dwLastTicks - dwStartTicks)
       oldPercent = newPercent
      End If
     Else
@@ -655,7 +655,7 @@ Namespace Shredding
    fileStr1 = New System.IO.FileStream(hFile1, IO.FileAccess.ReadWrite)
 
    Do While WriteSize > 0
-    Select Case currentPass
+    Select Case shredderKind
      Case ShredderType.Normal
       bSuccess = NormalShredder.SecureOverwrite(fileStr1, WriteSize)
      Case ShredderType.DoD5520
@@ -702,21 +702,21 @@ Namespace Shredding
   Private Shared buffersAlloced As Boolean = False
   Public Shared Function SecureOverwrite(ByVal FileHandle As IO.FileStream, ByVal Length As Long) As Boolean
    If Not buffersAlloced Then
-    Dim size As Integer
-    For size = 0 To cleanBuffer.Length - 1
-     ReDim cleanBuffer(size)(65535)
+    Dim bufPass As Integer
+    For bufPass = 0 To cleanBuffer.Length - 1
+     ReDim cleanBuffer(bufPass)(65535)
 
-     Select Case size
+     Select Case bufPass
       Case 0
       Case 1
        Dim i As Integer
        For i = 0 To 65535
-        cleanBuffer(size)(i) = Byte.MaxValue
+        cleanBuffer(bufPass)(i) = Byte.MaxValue
        Next
       Case 2
        Dim i As Integer
        For i = 0 To 65535
-        cleanBuffer(size)(i) = ShredderConst.s_rand.Next() And 255
+        cleanBuffer(bufPass)(i) = ShredderConst.s_rand.Next() And 255
        Next
      End Select
     Next
