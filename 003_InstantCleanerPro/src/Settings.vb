@@ -185,7 +185,7 @@ Class Settings
             ' Only an exact three-character value is parsed. Anything else keeps Enabled True and
             ' Uninstalling at its default, and malformed text is ignored by the Catch.
             If value.Length = 3 Then
-                Dim parts() As String = value.Split(CType(":", Char))
+                Dim parts() As String = value.Split(":"c)
                 fromReg.Enabled = parts(0) = "1"
                 fromReg.Uninstalling = parts(1) = "1"
             End If
@@ -735,7 +735,7 @@ Class Settings
             Try
                 Dim vals As String = Settings.ReadString(RecycleBinHotkeyEntry)
                 If vals.Length > 0 Then
-                    Dim pieces() As String = vals.Split(CType(":", Char))
+                    Dim pieces() As String = vals.Split(":"c)
                     retval(0) = CType(pieces(0), Keys)
                     retval(1) = CType(pieces(1), Keys)
                 End If
@@ -759,7 +759,7 @@ Class Settings
             Try
                 Dim vals As String = Settings.ReadString(GlobalHotkeyEntry)
                 If vals.Length > 0 Then
-                    Dim pieces() As String = vals.Split(CType(":", Char))
+                    Dim pieces() As String = vals.Split(":"c)
                     retval(0) = CType(pieces(0), Keys)
                     retval(1) = CType(pieces(1), Keys)
                 End If

@@ -626,7 +626,7 @@ Namespace Shredding
      TotalBytesWritten += WriteSize
      ' Percent is measured against BytesLeft, rounded to 2 decimals, capped at 100, and reported
      ' only when it changes.
-     newPercent = Math.Round(CType((TotalBytesWritten * 100) / BytesLeft, Double), 2)
+     newPercent = Math.Round((TotalBytesWritten * 100) / BytesLeft, 2)
      If newPercent > 100 Then
       newPercent = 100
      End If
