@@ -535,9 +535,8 @@ Class Settings
             Catch
                 If Helper.IsMinWindowsXP() Then
                     Dim command As String
-                    Dim application As String = g_strRegAppName
                     command = String.Format(g_strRegAppCmd, IIf(value, 1, 0))
-                    Helper.RunElevated(application, command, True, True)
+                    Helper.RunElevated(g_strRegAppName, command, True, True)
                 End If
             End Try
         End Set
@@ -584,9 +583,7 @@ Class Settings
             ' New Date(ticks) has Kind Unspecified, which ToLocalTime treats as UTC. This matches
             ' the setter's ToUniversalTime.
             Dim d As New Date(tick)
-            Dim dt As DateTime = d
-            dt = dt.ToLocalTime()
-            Return dt
+            Return d.ToLocalTime()
         End Get
         Set(ByVal value As Date)
             value = value.ToUniversalTime()
@@ -682,7 +679,6 @@ Class Settings
         Set(ByVal value As Boolean)
             Try
                 Dim temp As String
-                Dim application As String
                 Dim command As String
                 Dim manifest As String
 
@@ -710,11 +706,9 @@ Class Settings
                 sw.Close()
 
 
-                application = g_strRegAppNameOld
-
                 ' regedit /s imports the temporary file without a prompt.
                 command = String.Format(g_strRegAppCmdOld, temp)
-                Helper.RunElevated(application, command, True, False)
+                Helper.RunElevated(g_strRegAppNameOld, command, True, False)
                 ' The import has ended, so its temporary file goes.
                 File.Delete(temp)
 
@@ -746,8 +740,7 @@ Class Settings
         Set(ByVal value() As Keys)
             ' Stored as two integers "a:b". For example, Keys.Control and Keys.R give "131072:82".
             ' The value must have at least two elements.
-            Dim s As String = String.Format("{0}:{1}", CType(value(0), Integer), CType(value(1), Integer))
-            Settings.WriteString(RecycleBinHotkeyEntry, s)
+            Settings.WriteString(RecycleBinHotkeyEntry, String.Format("{0}:{1}", CType(value(0), Integer), CType(value(1), Integer)))
         End Set
     End Property
 
@@ -770,8 +763,7 @@ Class Settings
         Set(ByVal value() As Keys)
             ' Same "a:b" integer format as RecycleBinHotkey. The value must have at least two
             ' elements.
-            Dim s As String = String.Format("{0}:{1}", CType(value(0), Integer), CType(value(1), Integer))
-            Settings.WriteString(GlobalHotkeyEntry, s)
+            Settings.WriteString(GlobalHotkeyEntry, String.Format("{0}:{1}", CType(value(0), Integer), CType(value(1), Integer)))
         End Set
     End Property
 End Class
