@@ -217,10 +217,10 @@ Class Settings
         Get
             ' CodeBase is a file URI. LocalPath converts it to a file system path.
             Dim lPath As String = GetType(Settings).Assembly.CodeBase
-            Dim lPath2 As String
+            Dim localPath As String
             Dim lUri As Uri = New Uri(lPath)
-            lPath2 = lUri.LocalPath
-            Return System.IO.Path.GetDirectoryName(lPath2)
+            localPath = lUri.LocalPath
+            Return System.IO.Path.GetDirectoryName(localPath)
         End Get
     End Property
 
@@ -235,10 +235,10 @@ Class Settings
     Public Shared ReadOnly Property ExecutablePathClean() As String
         Get
             Dim lPath As String = GetType(Settings).Assembly.CodeBase
-            Dim lPath2 As String
+            Dim localPath As String
             Dim lUri As Uri = New Uri(lPath)
-            lPath2 = lUri.LocalPath
-            lPath = System.IO.Path.GetDirectoryName(lPath2)
+            localPath = lUri.LocalPath
+            lPath = System.IO.Path.GetDirectoryName(localPath)
             ' Returns an empty string rather than a path when the directory cannot be determined.
             If lPath IsNot Nothing AndAlso lPath.Length > 0 Then
                 Return System.IO.Path.Combine(lPath, "InstantCleanerPro.exe")
@@ -678,39 +678,39 @@ Class Settings
         End Get
         Set(ByVal value As Boolean)
             Try
-                Dim temp As String
+                Dim tempFile As String
                 Dim command As String
-                Dim manifest As String
+                Dim resourceName As String
 
                 If value Then
-                    manifest = "InstantCleanerPro.shred-in.reg"
+                    resourceName = "InstantCleanerPro.shred-in.reg"
                 Else
-                    manifest = "InstantCleanerPro.shred-out.reg"
+                    resourceName = "InstantCleanerPro.shred-out.reg"
                 End If
 
                 ' The embedded .reg template is chosen by value. A missing resource leaves the
                 ' shell untouched.
-                Dim stream As Stream = GetType(Settings).Assembly.GetManifestResourceStream(manifest)
+                Dim stream As Stream = GetType(Settings).Assembly.GetManifestResourceStream(resourceName)
                 If stream Is Nothing Then Exit Property
                 Dim reader As New StreamReader(stream)
-                Dim s As String = reader.ReadToEnd()
+                Dim regText As String = reader.ReadToEnd()
                 reader.Close()
 
                 ' String values in a .reg file escape backslashes, hence the doubling. Since this
                 ' uses String.Format, literal braces in the template must be written doubled.
-                s = String.Format(s, Settings.ExecutablePathClean.Replace("\", "\\"))
+                regText = String.Format(regText, Settings.ExecutablePathClean.Replace("\", "\\"))
 
-                temp = System.IO.Path.GetTempFileName()
-                Dim sw As New StreamWriter(temp, False) ' False = overwrite it
-                sw.Write(s)
+                tempFile = System.IO.Path.GetTempFileName()
+                Dim sw As New StreamWriter(tempFile, False) ' False = overwrite it
+                sw.Write(regText)
                 sw.Close()
 
 
                 ' regedit /s imports the temporary file without a prompt.
-                command = String.Format(g_strRegAppCmdOld, temp)
+                command = String.Format(g_strRegAppCmdOld, tempFile)
                 Helper.RunElevated(g_strRegAppNameOld, command, True, False)
                 ' The import has ended, so its temporary file goes.
-                File.Delete(temp)
+                File.Delete(tempFile)
 
                 ' Records the state re-read from the registry, not the requested value, so a
                 ' refused or failed import is saved as the actual state.
