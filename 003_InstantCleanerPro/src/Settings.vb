@@ -725,7 +725,7 @@ Class Settings
     Public Shared Property RecycleBinHotkey() As Keys()
         Get
             ' Returns two zero keys when the entry is missing or malformed.
-            Dim retval() As Keys = {CType(0, Keys), CType(0, Keys)}
+            Dim retval() As Keys = {Keys.None, Keys.None}
             Try
                 Dim vals As String = Settings.ReadString(RecycleBinHotkeyEntry)
                 If vals.Length > 0 Then
@@ -748,7 +748,7 @@ Class Settings
     Public Shared Property GlobalHotkey() As Keys()
         Get
             ' Returns two zero keys when the entry is missing or malformed.
-            Dim retval() As Keys = {CType(0, Keys), CType(0, Keys)}
+            Dim retval() As Keys = {Keys.None, Keys.None}
             Try
                 Dim vals As String = Settings.ReadString(GlobalHotkeyEntry)
                 If vals.Length > 0 Then
