@@ -34,7 +34,6 @@ Friend Class InterProcessHelper
    Public Shared Sub SetSelectedFiles(ByVal args As String())
       Dim ptr As IntPtr
       Dim buffer As Byte()
-      Dim pCur As IntPtr
       Dim i As Integer
 
       ' If the mapping cannot be created or mapped, nothing is written.
@@ -43,8 +42,7 @@ Friend Class InterProcessHelper
       Marshal.WriteInt32(g_pData, args.Length) 'For the number of files
 
       'Set iOffData to the end of our header (aka the first 4 bytes)
-      pCur = New IntPtr(g_pData.ToInt64() + g_iOffData)
-      ptr = pCur
+      ptr = New IntPtr(g_pData.ToInt64() + g_iOffData)
 
       'Loop through the array, setting strings in our data block
       For i = 0 To args.Length - 1
@@ -54,13 +52,11 @@ Friend Class InterProcessHelper
          'Copy the length of the array at this pointer
          Marshal.WriteInt32(ptr, buffer.Length)
          '+ 4 for the size we just wrote
-         pCur = New IntPtr(ptr.ToInt64() + g_cbInt)
-         ptr = pCur
+         ptr = New IntPtr(ptr.ToInt64() + g_cbInt)
          'Copy the array at this pointer
          Marshal.Copy(buffer, 0, ptr, buffer.Length)
          '+ buffer.Length for the size we just wrote
-         pCur = New IntPtr(ptr.ToInt64() + buffer.Length)
-         ptr = pCur
+         ptr = New IntPtr(ptr.ToInt64() + buffer.Length)
       Next i
       ' The count holds only the files written.
       Marshal.WriteInt32(g_pData, i)
@@ -69,7 +65,6 @@ Friend Class InterProcessHelper
    End Sub
 
    Public Shared Function GetSelectedFiles() As String()
-      Dim pCur As IntPtr
       Dim ptr As IntPtr
       Dim i As Integer
       Dim buffer As Byte()
@@ -88,8 +83,7 @@ Friend Class InterProcessHelper
       Dim arr(cFiles - 1) As String
       Dim offset As Integer = g_iOffData
 
-      pCur = New IntPtr(g_pData.ToInt64() + g_iOffData)
-      ptr = pCur
+      ptr = New IntPtr(g_pData.ToInt64() + g_iOffData)
       Dim sLength As Integer
 
       For i = 0 To arr.Length - 1
@@ -102,8 +96,7 @@ Friend Class InterProcessHelper
          'Get the length of the string
          sLength = Marshal.ReadInt32(ptr)
          '+ 4 for the size we just got
-         pCur = New IntPtr(ptr.ToInt64() + g_cbInt)
-         ptr = pCur
+         ptr = New IntPtr(ptr.ToInt64() + g_cbInt)
          offset += g_cbInt
          ' A string must fit in the bytes that remain. Any bad value returns an empty array rather
          ' than partial data.
@@ -117,8 +110,7 @@ Friend Class InterProcessHelper
          'Copy the string back to the array
          arr(i) = System.Text.Encoding.Unicode.GetString(buffer)
          '+ sLength for the size we just read
-         pCur = New IntPtr(ptr.ToInt64() + sLength)
-         ptr = pCur
+         ptr = New IntPtr(ptr.ToInt64() + sLength)
          offset += sLength
       Next i
 
