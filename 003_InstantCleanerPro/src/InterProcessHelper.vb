@@ -6,8 +6,8 @@ Imports System.Runtime.InteropServices
 ''' terminator. Example: {"C:\a"} takes 4 + 4 + 8 = 16 bytes.
 ''' </summary>
 Friend Class InterProcessHelper
-   Private Const MaxFileLength As Integer = &H1000
-   Private Const FileName As String = "ICP_ShredderSupport"
+   Private Const MappingSize As Integer = &H1000
+   Private Const MappingName As String = "ICP_ShredderSupport"
    Private Const g_cbInt As Integer = 4
    Private Const g_iOffData As Integer = 4
 
@@ -20,13 +20,13 @@ Friend Class InterProcessHelper
       ' call, and each public method unmaps it at the end.
       If g_hMap.Equals(IntPtr.Zero) Then
          'PAGE_READWRITE
-         g_hMap = NativeMethods.CreateFileMapping(NativeMethods.InvalidHandleValue, IntPtr.Zero, 4, 0, MaxFileLength, FileName)
+         g_hMap = NativeMethods.CreateFileMapping(NativeMethods.InvalidHandleValue, IntPtr.Zero, 4, 0, MappingSize, MappingName)
       End If
       If g_hMap.Equals(IntPtr.Zero) Then
          g_pData = IntPtr.Zero
       Else
          'FILE_MAP_ALL_ACCESS
-         g_pData = NativeMethods.MapViewOfFile(g_hMap, &HF001F, 0, 0, MaxFileLength)
+         g_pData = NativeMethods.MapViewOfFile(g_hMap, &HF001F, 0, 0, MappingSize)
       End If
       Return g_pData.Equals(IntPtr.Zero) = False
    End Function
@@ -48,7 +48,7 @@ Friend Class InterProcessHelper
       For i = 0 To args.Length - 1
          buffer = System.Text.Encoding.Unicode.GetBytes(args(i))
          ' A file whose length and name would run past the view is left out, with those after it.
-         If ptr.ToInt64() - g_pData.ToInt64() + g_cbInt + buffer.Length > MaxFileLength Then Exit For
+         If ptr.ToInt64() - g_pData.ToInt64() + g_cbInt + buffer.Length > MappingSize Then Exit For
          'Copy the length of the array at this pointer
          Marshal.WriteInt32(ptr, buffer.Length)
          '+ 4 for the size we just wrote
@@ -75,7 +75,7 @@ Friend Class InterProcessHelper
       Dim cFiles As Integer = Marshal.ReadInt32(g_pData)
       ' (4096 - 4) \ 4 = 1023 is the most entries that can fit, which happens when every string is
       ' empty.
-      If cFiles < 0 OrElse cFiles > (MaxFileLength - g_iOffData) \ g_cbInt Then
+      If cFiles < 0 OrElse cFiles > (MappingSize - g_iOffData) \ g_cbInt Then
          NativeMethods.UnmapViewOfFile(g_pData)
          Return New String() {}
       End If
@@ -89,7 +89,7 @@ Friend Class InterProcessHelper
       For i = 0 To arr.Length - 1
          ' Each length prefix must lie fully inside the 4096 bytes. Otherwise the whole result is
          ' discarded.
-         If offset > MaxFileLength - g_cbInt Then
+         If offset > MappingSize - g_cbInt Then
             NativeMethods.UnmapViewOfFile(g_pData)
             Return New String() {}
          End If
@@ -100,7 +100,7 @@ Friend Class InterProcessHelper
          offset += g_cbInt
          ' A string must fit in the bytes that remain. Any bad value returns an empty array rather
          ' than partial data.
-         If sLength < 0 OrElse sLength > MaxFileLength - offset Then
+         If sLength < 0 OrElse sLength > MappingSize - offset Then
             NativeMethods.UnmapViewOfFile(g_pData)
             Return New String() {}
          End If
