@@ -177,14 +177,14 @@ Friend Class ExtensionSupport
       For Each ext As IExtension In Extensions
          For Each section As ScanSection In ext.Sections
             Dim current As ScanSection = Nothing
-            For Each temp As ScanSection In s_sections
-               If section.Name <> temp.Name Then
+            For Each existing As ScanSection In s_sections
+               If section.Name <> existing.Name Then
                   Continue For
                End If
 
-               current = temp
+               current = existing
                Exit For
-            Next temp
+            Next existing
 
             If current Is Nothing Then
                s_sections.Add(section)

@@ -210,12 +210,12 @@ Friend Class Helper
    End Function
 
    Public Shared Function LoadImage(ByVal name As String) As Image
-      Dim info As Stream = GetType(Helper).Assembly.GetManifestResourceStream("InstantCleanerPro." & name & ".png")
+      Dim stream As Stream = GetType(Helper).Assembly.GetManifestResourceStream("InstantCleanerPro." & name & ".png")
       ' A missing resource gives Nothing, not an exception.
-      If info Is Nothing Then Return Nothing
+      If stream Is Nothing Then Return Nothing
       ' The stream is not disposed, because Image.FromStream needs it open for the lifetime of the
       ' image.
-      Return Image.FromStream(info)
+      Return Image.FromStream(stream)
    End Function
 
    Public Shared ReadOnly Property IsDwmEnabled() As Boolean

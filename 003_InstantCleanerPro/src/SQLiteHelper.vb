@@ -24,16 +24,16 @@ Class SQLiteHelper
         Try
             conn = [Open](file)
             Dim sql As String
-            Dim s As String = ""
+            Dim columns As String = ""
             For i As Integer = 0 To fields.Length - 1
-                s &= fields(i)
+                columns &= fields(i)
                 If i < fields.Length - 1 Then
-                    s &= ", "
+                    columns &= ", "
                 End If
             Next
 
             Dim query As String = "SELECT {0} FROM {1}"
-            sql = String.Format(query, s, table)
+            sql = String.Format(query, columns, table)
             Dim da As SQLiteDataAdapter = New SQLiteDataAdapter(sql, conn)
             Dim ds As DataSet = New DataSet
             da.Fill(ds)
@@ -74,8 +74,8 @@ Class SQLiteHelper
                 sql = String.Format(deleteWhereId, table, id)
             End If
 
-            Dim da As SQLiteCommand = New SQLiteCommand(sql, conn)
-            da.ExecuteNonQuery()
+            Dim command As SQLiteCommand = New SQLiteCommand(sql, conn)
+            command.ExecuteNonQuery()
 
         Catch
         End Try
