@@ -155,10 +155,9 @@ Friend Class ExtensionSupport
 			Dim extensionAssembly As Assembly = Assembly.LoadFrom(info.AssemblyPath)
 
 			'Create the instance
-			Dim objExtension As Object = extensionAssembly.CreateInstance(info.ClassName)
 			' If the class is not found, CreateInstance returns Nothing and the Initialize call
 			' throws. The Catch turns that into Nothing.
-			ext = CType(objExtension, IExtension)
+			ext = CType(extensionAssembly.CreateInstance(info.ClassName), IExtension)
 			ext.Initialize(info.Enabled)
       Catch ex As Exception
          'Configuration or initialization failed
