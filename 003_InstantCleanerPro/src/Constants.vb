@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices
-
 ''' <summary>
 ''' Shared names for registry keys, folders, files and ids. Registry paths carry no hive prefix, so
 ''' they must be opened under a hive root such as Registry.CurrentUser; Helper.OpenRegistryKey
@@ -7,7 +5,6 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 Friend Class Constants
 	'Browsers
-	<MarshalAs(UnmanagedType.LPStr)> _
 	Public Shared BasePStoreProviderGuid As Guid = _
 		New Guid("{8a078c30-3755-11d0-a0bd-00aa0061426a}")
 	Public Const InternetExplorerPStoreGuid As String _
