@@ -112,7 +112,7 @@ Public Class WizardTests
          Settings.AutoUpdateMethod = 0
          Settings.LoggingMethod = 0
          Settings.GlobalHotkey = {Keys.None, Keys.None}
-         Settings.WritePreference3("awspSched", True)
+         Settings.WriteTernaryPreference("awspSched", True)
       End Try
    End Sub
 

@@ -175,10 +175,10 @@ Class AeroWizardOptionsPage
 
         ' Panel expanded states are keyed by control Name, so renaming a panel loses its saved
         ' state.
-        Settings.WritePreference3(awspGeneral.Name, awspGeneral.ContentVisible)
-        Settings.WritePreference3(awspSched.Name, awspSched.ContentVisible)
-        Settings.WritePreference3(awspExcl.Name, awspExcl.ContentVisible)
-        Settings.WritePreference3(awspExt.Name, awspExt.ContentVisible)
+        Settings.WriteTernaryPreference(awspGeneral.Name, awspGeneral.ContentVisible)
+        Settings.WriteTernaryPreference(awspSched.Name, awspSched.ContentVisible)
+        Settings.WriteTernaryPreference(awspExcl.Name, awspExcl.ContentVisible)
+        Settings.WriteTernaryPreference(awspExt.Name, awspExt.ContentVisible)
 
         pnlExclusions.SaveExclusions()
 
@@ -236,10 +236,10 @@ Class AeroWizardOptionsPage
 
         ' Only ToggledOn changes a panel. Any other stored state leaves it as the designer built
         ' it.
-        If Settings.ReadPreference3(awspGeneral.Name) = Helper.TernaryPref.ToggledOn Then awspGeneral.Toggle()
-        If Settings.ReadPreference3(awspSched.Name) = Helper.TernaryPref.ToggledOn Then awspSched.Toggle()
-        If Settings.ReadPreference3(awspExcl.Name) = Helper.TernaryPref.ToggledOn Then awspExcl.Toggle()
-        If Settings.ReadPreference3(awspExt.Name) = Helper.TernaryPref.ToggledOn Then awspExt.Toggle()
+        If Settings.ReadTernaryPreference(awspGeneral.Name) = Helper.TernaryPref.ToggledOn Then awspGeneral.Toggle()
+        If Settings.ReadTernaryPreference(awspSched.Name) = Helper.TernaryPref.ToggledOn Then awspSched.Toggle()
+        If Settings.ReadTernaryPreference(awspExcl.Name) = Helper.TernaryPref.ToggledOn Then awspExcl.Toggle()
+        If Settings.ReadTernaryPreference(awspExt.Name) = Helper.TernaryPref.ToggledOn Then awspExt.Toggle()
         pnlExclusions.LoadExclusions()
         pnlExt.LoadSettings()
 

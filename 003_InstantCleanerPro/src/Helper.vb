@@ -244,7 +244,7 @@ Friend Class Helper
          Return SystemInformation.DragFullWindows
       End Get
    End Property
-   ''' <summary>Stored state of a slide panel (Settings.WritePreference3): 0 expanded, 1 collapsed.</summary>
+   ''' <summary>Stored state of a slide panel (Settings.WriteTernaryPreference): 0 expanded, 1 collapsed.</summary>
    Public Enum TernaryPref
       ToggledOn = 1
    End Enum

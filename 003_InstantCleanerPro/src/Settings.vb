@@ -132,9 +132,9 @@ Class Settings
         key.Close()
     End Sub
 
-    Public Shared Sub WritePreference3(ByVal name As String, ByVal value As Boolean)
+    Public Shared Sub WriteTernaryPreference(ByVal name As String, ByVal value As Boolean)
         Dim key As RegistryKey = Settings.OpenRegKeyPrefs()
-        ' Stores True as 0 (1 + -1) and False as 1 (1 + 0). ReadPreference3 returns the raw
+        ' Stores True as 0 (1 + -1) and False as 1 (1 + 0). ReadTernaryPreference returns the raw
         ' number, and a missing value also reads 0.
         key.SetValue(name, (1 + CInt(value)))
         key.Close()
@@ -147,7 +147,7 @@ Class Settings
         Return value
     End Function
 
-    Public Shared Function ReadPreference3(ByVal name As String) As Integer
+    Public Shared Function ReadTernaryPreference(ByVal name As String) As Integer
         Dim key As RegistryKey = Settings.OpenRegKeyPrefs()
         Dim value As Integer = CType(key.GetValue(name, 0), Integer)
         key.Close()
