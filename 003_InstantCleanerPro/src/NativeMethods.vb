@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' by the dllmap entries of InstantCleanerPro.exe.config to the stand-in stubs/native/winapi.c.
 ''' </summary>
 Friend Class NativeMethods
-   Public Shared ReadOnly HWND_ALL As New IntPtr(&HFFFF)
+   Public Shared ReadOnly HWND_BROADCAST As New IntPtr(&HFFFF)
    Public Shared ReadOnly InvalidHandleValue As New IntPtr(-1)
    Public Shared ReadOnly HTCAPTION As New IntPtr(2)
 

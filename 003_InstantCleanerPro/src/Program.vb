@@ -165,13 +165,13 @@ Class Program
                     'Send the reopen message
                     'detailing that new files
                     'to shred are in the mapping.
-                    NativeMethods.SendMessage(NativeMethods.HWND_ALL, NativeMethods.WM_STARTERASEPRCSS, 0, 0)
+                    NativeMethods.SendMessage(NativeMethods.HWND_BROADCAST, NativeMethods.WM_STARTERASEPRCSS, 0, 0)
                 End If
             End If
 
             If Created = False Then
                 'Send the show/restore message for the original application to surface.
-                NativeMethods.SendNotifyMessage(NativeMethods.HWND_ALL, NativeMethods.WM_SHOWHIDEMAINWND, 0, 0)
+                NativeMethods.SendNotifyMessage(NativeMethods.HWND_BROADCAST, NativeMethods.WM_SHOWHIDEMAINWND, 0, 0)
                 Return False 'We want the current instance to go away
             Else
                 'This is the original instance

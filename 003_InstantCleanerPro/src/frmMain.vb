@@ -715,7 +715,7 @@ Partial Class frmMain
         Else
             ' The message is broadcast instead of shown directly, so whichever window handles
             ' WM_SHOWHIDEMAINWND restores itself.
-            NativeMethods.SendNotifyMessage(NativeMethods.HWND_ALL, NativeMethods.WM_SHOWHIDEMAINWND, 0, 0)
+            NativeMethods.SendNotifyMessage(NativeMethods.HWND_BROADCAST, NativeMethods.WM_SHOWHIDEMAINWND, 0, 0)
         End If
     End Sub
 

@@ -5,7 +5,7 @@
  * SHFileOperation.
  *
  * Window-manager calls return neutral values, but for these:
- * - SendMessage and SendNotifyMessage to HWND_ALL (0xFFFF) deliver the message to this process's
+ * - SendMessage and SendNotifyMessage to HWND_BROADCAST (0xFFFF) deliver the message to this process's
  *   own top-level windows (System.Windows.Forms' Application.OpenForms, through XplatUI.SendMessage:
  *   at once on the window's own thread, queued on another); other processes' windows are out of reach.
  * - FindWindow: the other programs' top-level windows are the files directly in the folder named
@@ -69,7 +69,7 @@ typedef int BOOL;
 
 /* ---- user32, gdi32, dwmapi: no window manager of Windows here ---- */
 
-#define HWND_ALL ((void *)(intptr_t)0xFFFF)
+#define HWND_BROADCAST ((void *)(intptr_t)0xFFFF)
 
 /* Sends the message to each of this process's open forms. */
 static void send_to_own_windows(int msg, int wparam, int lparam)
@@ -101,13 +101,13 @@ static void send_to_own_windows(int msg, int wparam, int lparam)
 
 int SendMessage(void *hwnd, int msg, int wparam, int lparam)
 {
-	if (hwnd == HWND_ALL) send_to_own_windows(msg, wparam, lparam);
+	if (hwnd == HWND_BROADCAST) send_to_own_windows(msg, wparam, lparam);
 	return 0;
 }
 
 BOOL SendNotifyMessage(void *hwnd, int msg, int wparam, int lparam)
 {
-	if (hwnd == HWND_ALL) send_to_own_windows(msg, wparam, lparam);
+	if (hwnd == HWND_BROADCAST) send_to_own_windows(msg, wparam, lparam);
 	return 1;
 }
 
